@@ -1,0 +1,7 @@
+#!/usr/bin/env bash
+# Builds every part of the week planner into bin/ (see README.md).
+set -euo pipefail
+cd "$(dirname "$0")"
+for project in 001_vga/src/vga.vbproj tests/Tests.vbproj; do
+  dotnet build "$project" -nologo -v quiet
+done
