@@ -56,7 +56,7 @@ Module Module1
 
     Function apath() As String
         Dim a$
-        a$ = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+        a$ = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
         ' The trailing backslash lets file names be appended directly.
         If Mid$(a$, Len(a$)) <> "\" Then a = a + "\"
         Return a

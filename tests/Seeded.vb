@@ -1,0 +1,43 @@
+''' <summary>
+''' A fresh Pocket Outlook store for each test (the stand-in reads POCKETOUTLOOK_STORE), seeded
+''' through the stand-in's own calls, and the standard output of the stand-in's Display.
+''' </summary>
+Module Seeded
+    Public Function FreshStore() As String
+        Dim folder = Path.Combine(Path.GetTempPath(), "weekplanner-tests", Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Dim store = Path.Combine(folder, "store.xml")
+        Environment.SetEnvironmentVariable("POCKETOUTLOOK_STORE", store)
+        Return store
+    End Function
+
+    Public Function Seed(subject As String, start As Date, ende As Date) As Integer
+        Dim o As New OutlookApplication
+        Dim a = o.CreateAppointment()
+        a.Subject = subject
+        a.Start = start
+        a.End = ende
+        a.Save()
+        Return a.Oid
+    End Function
+
+    Public Function Appointments() As List(Of Appointment)
+        Dim all As New List(Of Appointment)
+        For Each a As Appointment In New OutlookApplication().Calendar.Items
+            all.Add(a)
+        Next
+        Return all
+    End Function
+
+    Public Function Output(action As Action) As String
+        Dim before = Console.Out
+        Dim captured As New StringWriter
+        Console.SetOut(captured)
+        Try
+            action()
+        Finally
+            Console.SetOut(before)
+        End Try
+        Return captured.ToString()
+    End Function
+End Module
