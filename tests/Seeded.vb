@@ -21,6 +21,15 @@ Module Seeded
         Return a.Oid
     End Function
 
+    ''' <summary>A recurring series: the stand-in's store takes it as the device's database would.</summary>
+    Public Sub SeedSeries(subject As String, start As Date, type As RecurrenceType)
+        Dim oid = Seed(subject, start, start.AddHours(1))
+        Dim store = Environment.GetEnvironmentVariable("POCKETOUTLOOK_STORE")
+        Dim doc = Xml.Linq.XDocument.Load(store)
+        doc.Root.Elements("item").Single(Function(e) CInt(e.Attribute("Oid")) = oid).SetAttributeValue("RecurrenceType", CInt(type))
+        doc.Save(store)
+    End Sub
+
     Public Function Appointments() As List(Of Appointment)
         Dim all As New List(Of Appointment)
         For Each a As Appointment In New OutlookApplication().Calendar.Items

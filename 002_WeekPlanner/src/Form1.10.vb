@@ -8,7 +8,7 @@ Imports InTheHand
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Private Sub MenuItem29_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem29.Click
+    Private Sub MenuItem29_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem29.Click, Button3.Click
         If Share = True Then
             msgShare()
             ' In share mode the arrows do not step a week. They jump to the 15th of a random month
@@ -27,7 +27,7 @@ Partial Public Class Form1
         readAll()
     End Sub
 
-    Private Sub MenuItem30_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem30.Click
+    Private Sub MenuItem30_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem30.Click, Button1.Click
         If Share = True Then
             msgShare()
             Randomize()
@@ -361,7 +361,7 @@ Partial Public Class Form1
             Dim tag As Byte() = CType(users.GetValue("AlarmDays"), Byte())
             ' AlarmTime holds minutes past midnight, high byte second. The bytes &H1E, &H02 give
             ' &H21E = 542, shown as 09:02.
-            Dim x = Int("&H" & Hex(username(1).ToString) & Hex(username(0).ToString))
+            Dim x = Int("&H" & Hex(username(1).ToString) & Strings.Right("0" & Hex(username(0).ToString), 2))
             Dim y2 = Int("&H" & Hex(status(0).ToString))
             ' A first AlarmFlags byte of 1 puts the bell symbol before the entry; any other value
             ' gets three spaces.

@@ -1161,6 +1161,7 @@ Partial Public Class Form1
         Me.Controls.Add(Me.ToolBar1)
         Me.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular)
         Me.Menu = Me.MainMenu1
+        Me.KeyPreview = True
         Me.Text = "Wochenplaner"
 
     End Sub

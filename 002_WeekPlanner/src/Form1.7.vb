@@ -35,7 +35,7 @@ Partial Public Class Form1
             Dim t
             ' The time is two bytes, low byte first, read as minutes after midnight. For example,
             ' bytes 1E 02 give &H21E = 542 minutes, which is 09:02.
-            t = Int("&H" & Hex(c(1).ToString) & Hex(c(0).ToString))
+            t = Int("&H" & Hex(c(1).ToString) & Strings.Right("0" & Hex(c(0).ToString), 2))
             x = Int("&H" & Hex(d(0).ToString))
             ' Only alarms with flag 1 are listed below, and their text gets the bell mark.
             If x = 1 Then b = klingel & " " Else b = "   "

@@ -345,7 +345,7 @@ Partial Public Class Form1
     Label1.Visible = Not (Label1.Visible)
   End Sub
 
-  Private Sub MenuItem31_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem31.Click
+  Private Sub MenuItem31_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem31.Click, Button2.Click
     If Share = True Then
       msgShare()
     Else

@@ -87,7 +87,7 @@ Public Class Form2
         Dim cur, datumzeit, beispielbild, dark, darkd, darkb As Object
         ' The last day of the month is the day before the first of the next month. Monat 12 gives
         ' DateSerial(Jahr, 13, 1), which rolls into January, so Monatsende is 31.
-        Monatsende = Day(DateAdd("d", -1, DateSerial(Jahr, Monat + 1, 1)))
+        Monatsende = VB.Day(DateAdd("d", -1, DateSerial(Jahr, Monat + 1, 1)))
         Select Case was
             Case 1
                 von = FormatDateTime(datex, 2)
@@ -140,9 +140,9 @@ Public Class Form2
             If returnvalue = "" Or days > 1 Then
             Else
                 If current <> cur Then
-                    datei = Day(current) & "-" & Day(cur)
+                    datei = VB.Day(current) & "-" & VB.Day(cur)
                 Else
-                    datei = Day(current)
+                    datei = VB.Day(current)
                 End If
                 Dim Anfangszeit As Object = FormatDateTime(myitem.Start, DateFormat.ShortTime)
                 Dim Endezeit As Object = FormatDateTime(myitem.End, DateFormat.ShortTime)
@@ -216,23 +216,7 @@ Public Class Form2
         Dim current, za As Date
         Dim summer As Object
         Dim dateiv, darkd, darkb, dark As Object
-        ' Example: a Wednesday has Weekday 4, so zc = 4 reaches Sunday and -6 reaches Monday. A
-        ' Sunday (1) uses zc = 0, so it is the last day of its own week.
-        Dim zc As Object = 8 - Weekday(datex, FirstDayOfWeek.Sunday)
-        If Weekday(datex, FirstDayOfWeek.Sunday) = 1 Then
-            zc = 0
-        End If
-        ' When first is True the window moves one day earlier: it ends on a Saturday and starts on
-        ' the Sunday before it.
-        If first = False Then
-            sonntag = DateAdd(DateInterval.Day, zc, datex)
-            montag = DateAdd(DateInterval.Day, -6, sonntag)
-        Else
-            sonntag = DateAdd(DateInterval.Day, zc - 1, datex)
-            montag = DateAdd(DateInterval.Day, -6, sonntag)
-        End If
-        montag = FormatDateTime(montag, DateFormat.ShortDate)
-        sonntag = FormatDateTime(sonntag, DateFormat.ShortDate)
+        wochenGrenzen()
         Dim MyApplication As New OutlookApplication()
         Dim anfang As Object
         ' The look-back is 365 days when VersionOS() returns 2005 and 31 days otherwise. An entry

@@ -284,7 +284,7 @@ Module Module1
         If Sprache = 1 Then WocheX += 1
     End Function
 
-    Function firstDayofWeek() As Object
+    Private Function firstDayofWeek() As Object
 
         ' Sunday 3 March 2002 to Tuesday 5 March 2002 crosses a week start only at Monday or
         ' Tuesday. The result is 0 when the system week starts on Sunday and 1 when it starts on

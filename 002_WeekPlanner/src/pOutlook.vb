@@ -74,6 +74,30 @@ Module pOutlook
         End Select
     End Sub
 
+    ''' <summary>
+    ''' Sets montag and sonntag, as short-date strings, to the first and last day of the week of
+    ''' datex (Sunday to Saturday when first is set). The week view and the day view share it.
+    ''' </summary>
+    Public Sub wochenGrenzen()
+        ' Example: a Wednesday has Weekday 4, so zc = 4 reaches Sunday and -6 reaches Monday. A
+        ' Sunday (1) uses zc = 0, so it is the last day of its own week.
+        Dim zc As Object = 8 - Weekday(datex, FirstDayOfWeek.Sunday)
+        If Weekday(datex, FirstDayOfWeek.Sunday) = 1 Then
+            zc = 0
+        End If
+        ' When first is True the window moves one day earlier: it ends on a Saturday and starts on
+        ' the Sunday before it.
+        If first = False Then
+            sonntag = DateAdd(DateInterval.Day, zc, datex)
+            montag = DateAdd(DateInterval.Day, -6, sonntag)
+        Else
+            sonntag = DateAdd(DateInterval.Day, zc - 1, datex)
+            montag = DateAdd(DateInterval.Day, -6, sonntag)
+        End If
+        montag = FormatDateTime(montag, DateFormat.ShortDate)
+        sonntag = FormatDateTime(sonntag, DateFormat.ShortDate)
+    End Sub
+
     Public Sub poLogOut()
         On Error Resume Next
     End Sub

@@ -318,7 +318,7 @@ Module symeno
     Public Function apath()
         ' The result always ends in a backslash, so callers can append file names directly, as
         ' with Pfad & exe.
-        Dim Pfad = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+        Dim Pfad = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
         If Mid(Pfad, Len(Pfad)) <> "\" Then
             apath = Pfad & "\"
         Else

@@ -1,0 +1,55 @@
+// Stand-in for Resco.Controls' OutlookMonthCalendar and DayCell (the year view's month grid), which
+// no registry serves. It hands on to Windows Forms' MonthCalendar, with the "today" line below it.
+// Only the members that the year view calls are here.
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.Linq;
+using System.Windows.Forms;
+
+namespace Resco.Controls
+{
+    /// <summary>A day to be shown in bold, with its text, image, tooltip and colours.</summary>
+    public class DayCell
+    {
+        public DayCell(DateTime date) { Date = date; }
+
+        public DateTime Date { get; }
+        public string Text { get; set; }
+        public Image Image { get; set; }
+        public string TooltipText { get; set; }
+        public Color ForeColor { get; set; }
+        public Color BackColor { get; set; }
+    }
+
+    public class OutlookMonthCalendar : UserControl
+    {
+        readonly MonthCalendar months = new MonthCalendar { ShowToday = false, MaxSelectionCount = 1 };
+        readonly Label today = new Label { Dock = DockStyle.Bottom, TextAlign = ContentAlignment.MiddleLeft };
+
+        public OutlookMonthCalendar()
+        {
+            Controls.Add(months);
+            Controls.Add(today);
+            months.DateSelected += (sender, e) => OnClick(EventArgs.Empty);
+        }
+
+        public bool DaysGrid { get; set; }
+        public int TitleHeight { get; set; }
+        public int TooltipDelay { get; set; }
+        public Color WeekendSaturdayBackColor { get; set; }
+        public Color WeekendSundayBackColor { get; set; }
+        public List<DayCell> CustomBoldedDates { get; } = new List<DayCell>();
+
+        public string TodayText { get => today.Text; set => today.Text = value; }
+
+        /// <summary>The selected date; the grid starts at its month.</summary>
+        public DateTime Value { get => months.SelectionStart; set => months.SetDate(value); }
+
+        /// <summary>Months shown, Width as columns and Height as rows.</summary>
+        public Size CalendarDimensions { get => months.CalendarDimensions; set => months.CalendarDimensions = value; }
+
+        /// <summary>Shows the added cells' dates in bold.</summary>
+        public void UpdateBoldedDates() => months.BoldedDates = CustomBoldedDates.Select(c => c.Date).ToArray();
+    }
+}
