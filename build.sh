@@ -2,6 +2,6 @@
 # Builds every part of the week planner into bin/ (see README.md).
 set -euo pipefail
 cd "$(dirname "$0")"
-for project in 001_vga/src/vga.vbproj 003_Project1/src/Project1.vbproj 002_WeekPlanner/src/WeekPlanner.vbproj tests/Tests.vbproj; do
+for project in 001_vga/src/vga.vbproj 003_Project1/src/Project1.vbproj 002_WeekPlanner/src/WeekPlanner.vbproj 004_Jahrx/src/Jahrx.vbproj tests/Tests.vbproj; do
   dotnet build "$project" -nologo -v quiet
 done

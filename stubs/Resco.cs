@@ -1,5 +1,5 @@
 // Stand-in for Resco.Controls' OutlookMonthCalendar and DayCell (the year view's month grid), which
-// no registry serves. It hands on to Windows Forms' MonthCalendar, with the "today" line below it.
+// no registry serves. It hands on to Windows Forms' MonthCalendar, with the "today" line under it.
 // Only the members that the year view calls are here.
 using System;
 using System.Collections.Generic;
@@ -25,13 +25,20 @@ namespace Resco.Controls
     public class OutlookMonthCalendar : UserControl
     {
         readonly MonthCalendar months = new MonthCalendar { ShowToday = false, MaxSelectionCount = 1 };
-        readonly Label today = new Label { Dock = DockStyle.Bottom, TextAlign = ContentAlignment.MiddleLeft };
+        readonly Label today = new Label { AutoSize = true };
 
         public OutlookMonthCalendar()
         {
             Controls.Add(months);
             Controls.Add(today);
             months.DateSelected += (sender, e) => OnClick(EventArgs.Empty);
+        }
+
+        /// <summary>The "today" line stands right under the months.</summary>
+        protected override void OnLayout(LayoutEventArgs e)
+        {
+            base.OnLayout(e);
+            today.Location = new Point(0, months.Bottom + 2);
         }
 
         public bool DaysGrid { get; set; }

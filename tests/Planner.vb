@@ -36,6 +36,15 @@ Module Planner
         Return planner
     End Function
 
+    ''' <summary>Closes the window; its timers, which the form does not own, are stopped with it.</summary>
+    Public Sub Finish(planner As Form1)
+        If planner Is Nothing Then Exit Sub
+        For Each clock In {planner.Timer1, planner.Timer2, planner.Timer3, planner.Timer4, planner.Timer5}
+            clock.Enabled = False
+        Next
+        planner.Dispose()
+    End Sub
+
     Public Sub Pump(Optional done As Func(Of Boolean) = Nothing, Optional milliseconds As Integer = 3000)
         Dim watch = Stopwatch.StartNew()
         Do

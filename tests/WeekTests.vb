@@ -13,7 +13,7 @@ Public Class WeekTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If planner IsNot Nothing Then planner.Dispose()
+        Finish(planner)
     End Sub
 
     <Fact>
@@ -129,7 +129,7 @@ Public Class WeekTests
         Assert.True(planner.Timer1.Enabled)
         Dim saved = File.ReadAllLines(Path.Combine(Folder, "color.ini"))
         Assert.Equal({"True", "09:30", "True"}, {saved(6), saved(11), saved(17)})
-        planner.Dispose()
+        Finish(planner)
         first = False : zv = ""
         planner = Start()
         Assert.True(planner.CheckBox2.Checked)

@@ -6,6 +6,8 @@ cd "$(dirname "$0")/.."
 ./build.sh || exit 1
 runner=$(ls "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 export MONO_IOMAP=all
+# The tests' registry (LocalMachine) is a fresh one.
+export MONO_REGISTRY_PATH=$(mktemp -d)
 mono "$runner" tests/bin/Tests.dll -noappdomain -parallel none -nologo | tee /tmp/weekplanner-tests.log
 status=${PIPESTATUS[0]}
 summary=$(grep -E "Total: [0-9]+" /tmp/weekplanner-tests.log | tail -1)

@@ -316,11 +316,11 @@ Module symeno
         End If
     End Sub
     Public Function apath()
-        ' The result always ends in a backslash, so callers can append file names directly, as
+        ' The result always ends in a directory separator, so callers can append file names directly, as
         ' with Pfad & exe.
         Dim Pfad = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
-        If Mid(Pfad, Len(Pfad)) <> "\" Then
-            apath = Pfad & "\"
+        If Mid(Pfad, Len(Pfad)) <> Path.DirectorySeparatorChar Then
+            apath = Pfad & Path.DirectorySeparatorChar
         Else
             apath = Pfad
         End If
