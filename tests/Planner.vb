@@ -54,6 +54,32 @@ Module Planner
         Loop While watch.ElapsedMilliseconds < milliseconds
     End Sub
 
+    ''' <summary>
+    ''' Does action; each modal window it opens (a question, the day view) is handed to reply, whose
+    ''' answer closes it. Returns the windows' titles in the order they came.
+    ''' </summary>
+    Public Function Modal(action As Action, reply As Func(Of Forms.Form, Forms.DialogResult)) As List(Of String)
+        Dim seen As New List(Of String)
+        Dim before = Forms.Application.OpenForms.Cast(Of Forms.Form).ToList()
+        Dim watcher As New Forms.Timer With {.Interval = 100}
+        AddHandler watcher.Tick,
+            Sub()
+                For Each window In Forms.Application.OpenForms.Cast(Of Forms.Form).ToList()
+                    If Not before.Contains(window) AndAlso window.Modal AndAlso window.Visible AndAlso window.DialogResult = Forms.DialogResult.None Then
+                        seen.Add(window.Text)
+                        window.DialogResult = reply(window)
+                    End If
+                Next
+            End Sub
+        watcher.Start()
+        Try
+            action()
+        Finally
+            watcher.Dispose()
+        End Try
+        Return seen
+    End Function
+
     ''' <summary>A pane's entries as they read, without the blanks and the "Ø" oid at their end.</summary>
     Public Function Entries(pane As Forms.ListBox) As String()
         Return pane.Items.Cast(Of Object).Select(Function(i) CStr(i).Split("Ø"c)(0).Trim()).ToArray()
@@ -64,7 +90,8 @@ Module Planner
         Dim t = target.GetType()
         Dim m As MethodInfo = Nothing
         Do While m Is Nothing
-            m = t.GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+            m = t.GetMethods(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.DeclaredOnly).
+                FirstOrDefault(Function(c) c.Name = method AndAlso c.GetParameters().Length = args.Length)
             t = t.BaseType
         Loop
         m.Invoke(target, args)

@@ -279,7 +279,7 @@ Module Feiertage
             Monat = 3
         Else
             endung = ostervt + tagkorr - 9
-            If endung = 26 And ostervt = 28 And tagkorr = 6 And jahrM > 10 Then endung = 18
+            If endung = 25 And ostervt = 28 And tagkorr = 6 And jahrM > 10 Then endung = 18
             ' Gauss's exception: a computed 26 April becomes 19 April.
             If endung = 26 Then endung = 19
             Monat = 4

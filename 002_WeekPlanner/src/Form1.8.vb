@@ -6,8 +6,9 @@ Partial Public Class Form1
     Private Sub cmenuItem1_Click(ByVal sender As Object, ByVal e As EventArgs)
         ' If LF is outside 1 to 8, itm stays Nothing and the later lines fail without a message.
         On Error Resume Next
-        ' LF 1 spans the whole week, datex to datex + 6. LF 2 to 8 each pick one day, datex + (LF
-        ' - 2), so LF 5 gives datex + 3.
+        ' LF 1 spans the whole week, its first day to its last. LF 2 to 8 each pick one day, the
+        ' week's first day + (LF - 2), so LF 5 gives the fourth day.
+        Dim datex As Date = CDate(montag)
         If LF = 1 Then
             dateN = datex
             dateM = DateAdd(DateInterval.Day, 6, datex)
