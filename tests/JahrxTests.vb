@@ -25,11 +25,19 @@ Public Class JahrxTests
     End Sub
 
     <Fact>
-    Public Sub EnglishTextsWhenTheDeviceIsNotGerman()
+    Public Sub TextsFollowTheDeviceLanguage()
         Assert.Equal(1, Jahrx.symeno.Sprache)
         Assert.Equal("Year View", year.Text)
         Assert.Equal("Go to", year.MenuItem1.Text)
         Assert.Equal("Today:", year.OutlookMonthCalendar1.TodayText)
+        Environment.SetEnvironmentVariable("LC_ALL", "de_DE.UTF-8")
+        Using german As New Jahrx.Jahrx
+            german.Show()
+            Environment.SetEnvironmentVariable("LC_ALL", "C")
+            Assert.Equal("Jahresansicht", german.Text)
+            Assert.Equal("Gehe zu", german.MenuItem1.Text)
+            Assert.Equal("Heute:", german.OutlookMonthCalendar1.TodayText)
+        End Using
     End Sub
 
     <Fact>

@@ -243,11 +243,30 @@ Public Class WeekTests
     End Sub
 
     <Fact>
-    Public Sub EnglishTextsWhenTheDeviceIsNotGerman()
+    Public Sub TextsFollowTheDeviceLanguage()
         planner = Start()
         Assert.Equal(1, Sprache)
         Assert.Equal("File", planner.MenuItem1.Text)
         Assert.Equal("Sunday as first day", planner.CheckBox2.Text)
         Assert.Equal("Tu:", planner.Label26.Text)
+        Finish(planner)
+        Environment.SetEnvironmentVariable("LC_ALL", "de_DE.UTF-8")
+        Try
+            planner = Start()
+        Finally
+            Environment.SetEnvironmentVariable("LC_ALL", "C")
+        End Try
+        Assert.Equal(0, Sprache)
+        Assert.Equal("Datei", planner.MenuItem1.Text)
+        Assert.Equal("Sonntag als 1. Tag", planner.CheckBox2.Text)
+        Assert.Equal("Di:", planner.Label26.Text)
+        Assert.Equal("Di 15", planner.Label3.Text)
+    End Sub
+
+    <Fact>
+    Public Sub TapOnTheBatteryBarSpeaksAndKeepsTheBatteryLine()
+        planner = Start()
+        Raise(planner.BatteryLife1, "OnClick", EventArgs.Empty)
+        Assert.StartsWith("Battery: " & planner.BatteryLife1.BatteryLifePercent & "% ", planner.Label11.Text)
     End Sub
 End Class

@@ -6,6 +6,9 @@ cd "$(dirname "$0")/.."
 ./build.sh || exit 1
 runner=$(ls "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 export MONO_IOMAP=all
+# The tests expect the invariant culture and a device language of English, unless they set another.
+export LC_ALL=C
+unset LANG LC_MESSAGES
 # The tests' registry (LocalMachine) is a fresh one.
 export MONO_REGISTRY_PATH=$(mktemp -d)
 mono "$runner" tests/bin/Tests.dll -noappdomain -parallel none -nologo | tee /tmp/weekplanner-tests.log
