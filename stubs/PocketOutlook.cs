@@ -40,28 +40,34 @@ namespace InTheHand.PocketOutlook
 
         public static string InfraredPath => Path.Combine(Path.GetDirectoryName(FilePath), "infrared.xml");
 
-        /// <summary>Runs a read-modify-write of a store file under a lock that all processes share.</summary>
-        public static T Change<T>(string path, Func<XElement, T> change)
+        /// <summary>Uses a store file under a lock that all processes share, waiting while another holds it.</summary>
+        static T Locked<T>(string path, FileAccess access, FileShare share, Func<FileStream, T> use)
         {
             Directory.CreateDirectory(Path.GetDirectoryName(path));
             for (var tries = 0; ; tries++)
             {
                 try
                 {
-                    using (var file = new FileStream(path, FileMode.OpenOrCreate, FileAccess.ReadWrite, FileShare.None))
-                    {
-                        var root = file.Length == 0 ? new XElement("store") : XElement.Load(file);
-                        var result = change(root);
-                        file.SetLength(0);
-                        root.Save(file);
-                        return result;
-                    }
+                    using (var file = new FileStream(path, FileMode.OpenOrCreate, access, share)) return use(file);
                 }
-                catch (IOException) when (tries < 100) { Thread.Sleep(20); }
+                catch (IOException) when (tries < 500) { Thread.Sleep(20); }
             }
         }
 
-        public static List<XElement> Read(string path) => Change(path, root => root.Elements("item").ToList());
+        /// <summary>A read-modify-write of a store file.</summary>
+        public static T Change<T>(string path, Func<XElement, T> change) =>
+            Locked(path, FileAccess.ReadWrite, FileShare.None, file =>
+            {
+                var root = file.Length == 0 ? new XElement("store") : XElement.Load(file);
+                var result = change(root);
+                file.SetLength(0);
+                root.Save(file);
+                return result;
+            });
+
+        public static List<XElement> Read(string path) =>
+            Locked(path, FileAccess.Read, FileShare.Read, file =>
+                file.Length == 0 ? new List<XElement>() : XElement.Load(file).Elements("item").ToList());
 
         public static int Add(XElement root, XElement item)
         {

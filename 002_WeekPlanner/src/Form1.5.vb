@@ -572,6 +572,7 @@ Partial Public Class Form1
         Me.ToolBar1.Buttons.Add(Me.ToolBarButton1)
         Me.ToolBar1.Buttons.Add(Me.ToolBarButton2)
         Me.ToolBar1.Buttons.Add(Me.ToolBarButton3)
+        Me.ToolBar1.Dock = System.Windows.Forms.DockStyle.Bottom
         Me.ToolBarButton1.ImageIndex = 0
         Me.ToolBarButton2.ImageIndex = 1
         '
