@@ -78,8 +78,8 @@ namespace InTheHand.PocketOutlook
             return oid;
         }
 
-        public static XElement Find(XElement root, int oid) =>
-            root.Elements("item").FirstOrDefault(e => (int)e.Attribute("Oid") == oid);
+        public static XElement Find(IEnumerable<XElement> items, int oid) =>
+            items.FirstOrDefault(e => (int)e.Attribute("Oid") == oid);
 
         public static OutlookItem Wrap(XElement e)
         {
@@ -106,12 +106,15 @@ namespace InTheHand.PocketOutlook
         internal void Set(string name, object value) =>
             fields.SetAttributeValue(name, Convert.ToString(value, CultureInfo.InvariantCulture));
 
+        internal int GetInt(string name, int empty) =>
+            Get(name) == "" ? empty : int.Parse(Get(name), CultureInfo.InvariantCulture);
+
         internal DateTime GetDate(string name) =>
             Get(name) == "" ? DateTime.MinValue : DateTime.Parse(Get(name), CultureInfo.InvariantCulture);
 
         internal void SetDate(string name, DateTime value) => Set(name, value.ToString("s", CultureInfo.InvariantCulture));
 
-        public int Oid => Get("Oid") == "" ? 0 : int.Parse(Get("Oid"), CultureInfo.InvariantCulture);
+        public int Oid => GetInt("Oid", 0);
 
         /// <summary>Writes the item into the store; its first Save gives it a new unique Oid.</summary>
         public void Save()
@@ -119,7 +122,7 @@ namespace InTheHand.PocketOutlook
             var item = new XElement(fields);
             var oid = Store.Change(Store.FilePath, root =>
             {
-                var old = Oid == 0 ? null : Store.Find(root, Oid);
+                var old = Oid == 0 ? null : Store.Find(root.Elements("item"), Oid);
                 if (old == null) return Store.Add(root, item);
                 old.ReplaceWith(item);
                 return Oid;
@@ -156,15 +159,15 @@ namespace InTheHand.PocketOutlook
         public string Body { get => Get("Body"); set => Set("Body", value); }
         public string Categories { get => Get("Categories"); set => Set("Categories", value); }
         public bool ReminderSet { get => Get("ReminderSet") == "True"; set => Set("ReminderSet", value); }
-        public int ReminderMinutesBeforeStart { get => Get("ReminderMinutesBeforeStart") == "" ? 0 : int.Parse(Get("ReminderMinutesBeforeStart")); set => Set("ReminderMinutesBeforeStart", value); }
-        public int ReminderOptions { get => Get("ReminderOptions") == "" ? 0 : int.Parse(Get("ReminderOptions")); set => Set("ReminderOptions", value); }
+        public int ReminderMinutesBeforeStart { get => GetInt("ReminderMinutesBeforeStart", 0); set => Set("ReminderMinutesBeforeStart", value); }
+        public int ReminderOptions { get => GetInt("ReminderOptions", 0); set => Set("ReminderOptions", value); }
 
         /// <summary>The series' type, or -1 for a single appointment.</summary>
         public RecurrencePattern RecurrencePattern =>
-            new RecurrencePattern((RecurrenceType)(Get("RecurrenceType") == "" ? -1 : int.Parse(Get("RecurrenceType"))));
+            new RecurrencePattern((RecurrenceType)GetInt("RecurrenceType", -1));
 
         /// <summary>Removes the appointment, a whole series for a recurring one, from the store.</summary>
-        public void Delete() => Store.Change(Store.FilePath, root => { Store.Find(root, Oid)?.Remove(); return 0; });
+        public void Delete() => Store.Change(Store.FilePath, root => { Store.Find(root.Elements("item"), Oid)?.Remove(); return 0; });
 
         internal override string Describe() =>
             Subject + ", " + Start.ToString("g", CultureInfo.CurrentCulture) + " - " + End.ToString("g", CultureInfo.CurrentCulture);
@@ -361,7 +364,7 @@ namespace InTheHand.PocketOutlook
 
         public OutlookItem GetItemFromOid(int oid, ItemType type)
         {
-            var e = Store.Read(Store.FilePath).FirstOrDefault(i => (int)i.Attribute("Oid") == oid);
+            var e = Store.Find(Store.Read(Store.FilePath), oid);
             return e == null ? null : Store.Wrap(e);
         }
 
