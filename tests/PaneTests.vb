@@ -16,10 +16,15 @@ Public Class PaneTests
         Finish(planner)
     End Sub
 
-    ''' <summary>Picks an entry of a pane, as a tap does, and clicks the context menu's item.</summary>
+    ''' <summary>
+    ''' Opens the context menu on a pane with the pointer on an entry (or, for -1, below them), as a
+    ''' right-click does, closes it and clicks its item.
+    ''' </summary>
     Private Function Menu(pane As Forms.ListBox, entry As Integer, item As Integer) As String
-        Raise(pane, "OnGotFocus", EventArgs.Empty)
-        If entry >= 0 Then pane.SelectedIndex = entry
+        Dim at = If(entry >= 0, pane.GetItemRectangle(entry).Location + New Size(5, 5), New Point(5, pane.ClientSize.Height - 2))
+        Forms.Cursor.Position = pane.PointToScreen(at)
+        Threading.Tasks.Task.Delay(200).ContinueWith(Sub(t) pane.BeginInvoke(New Action(Sub() Raise(CM, "Hide"))))
+        CM.Show(pane, at)
         Return Output(Sub() CM.MenuItems(item).PerformClick())
     End Function
 

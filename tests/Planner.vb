@@ -27,6 +27,7 @@ Module Planner
         planner.cacheinit()
         cat = ""
         Power = False
+        LF = Nothing
         planner.Show()
         Pump(Function() Power = True)
         If atWednesday Then

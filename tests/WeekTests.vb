@@ -42,6 +42,7 @@ Public Class WeekTests
         Assert.Equal({"09:00 Dentist  (Town)(Ξ●)"}, Entries(planner.ListBox3))
         Assert.Equal({"√ 11:00 Shopping"}, Entries(planner.ListBox7))
         Assert.Equal({"17.-19. Trip"}, Entries(planner.ListBox1))
+        Assert.Empty(planner.ListBox5.Items)
         Assert.Empty(planner.ListBox8.Items)
         Assert.Equal("Mo 14", planner.Label2.Text)
         Assert.Equal("Su 20", planner.Label8.Text)
@@ -112,8 +113,16 @@ Public Class WeekTests
         Assert.Equal({"10:00 Brunch"}, Entries(planner.ListBox2))
         Assert.Equal({"20:00 Party"}, Entries(planner.ListBox8))
         Assert.Equal("Su 13", planner.Label2.Text)
-        planner.Button1.PerformClick()
-        Assert.Equal(#12/20/2026#, CDate(montag))
+        For i = 1 To 8
+            planner.Button1.PerformClick()
+            Assert.Equal(#12/13/2026#.AddDays(7 * i), CDate(montag))
+        Next
+        For i = 7 To 0 Step -1
+            planner.Button3.PerformClick()
+            Assert.Equal(#12/13/2026#.AddDays(7 * i), CDate(montag))
+        Next
+        Raise(planner.MonthCalendar1, "OnDateSelected", New Forms.DateRangeEventArgs(#1/17/2027#, #1/17/2027#))
+        Assert.Equal(#1/17/2027#, CDate(montag))
     End Sub
 
     <Fact>
@@ -217,16 +226,26 @@ Public Class WeekTests
             clock.SetValue("AlarmDays", New Byte() {5}, Microsoft.Win32.RegistryValueKind.Binary)
             clock.SetValue("AlarmText", "Wake")
         End Using
+        Using clock = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\Microsoft\Clock\1")
+            clock.SetValue("AlarmTime", New Byte() {&H2D, 5}, Microsoft.Win32.RegistryValueKind.Binary)
+            clock.SetValue("AlarmFlags", New Byte() {1}, Microsoft.Win32.RegistryValueKind.Binary)
+            clock.SetValue("AlarmDays", New Byte() {1}, Microsoft.Win32.RegistryValueKind.Binary)
+            clock.SetValue("AlarmText", "Sleep")
+        End Using
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
         Try
             planner = Start()
             planner.MenuItem15.PerformClick()
-            Assert.Equal({klingel & " #1 04:21 Mo We "}, planner.ListBox10.Items.Cast(Of String))
+            Assert.Equal({klingel & " #1 04:21 Mo We ", klingel & " #2 22:05 Mo "}, planner.ListBox10.Items.Cast(Of String))
             planner.CheckBox6.Checked = True
             planner.Button15.PerformClick()
             Assert.Contains("04:21 Alarm#1 (" & klingel & " Wake)", Entries(planner.ListBox2))
+            Assert.Contains("22:05 Alarm#2 (" & klingel & " Sleep)", Entries(planner.ListBox2))
             Assert.Contains("04:21 Alarm#1 (" & klingel & " Wake)", Entries(planner.ListBox4))
             Assert.Empty(planner.ListBox3.Items)
         Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
             Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("Software\Microsoft\Clock")
         End Try
     End Sub

@@ -38,7 +38,7 @@ Partial Public Class Form1
             datex = DateSerial(y, m, t)
         Else
             If first = False Then datex = DateAdd(DateInterval.Day, 7, datex)
-            If first = True Then datex = DateAdd(DateInterval.Day, 8, datex)
+            If first = True Then datex = DateAdd(DateInterval.Day, 7, datex)
         End If
         Me.Refresh()
         readAll()
@@ -380,8 +380,8 @@ Partial Public Class Form1
             xx = Int("&H" & xx)
             xxx2 = " " & WeekDays3(xx)
             x = DateAdd(DateInterval.Minute, Int(x), zeit)
-            ' Keeps the first five characters of the time text, which is the hour and minute part.
-            x = Mid(x, 1, 5)
+            ' Keeps the hour and minute of the time.
+            x = Format(x, "HH:mm")
             Dim t = y2 & "#" & (i + 1) & " " & x & xxx2
             ListBox10.Items.Add(t)
         Next

@@ -62,6 +62,20 @@ Partial Public Class Form1
         For Each pane As ListBox In New ListBox() {ListBox1, ListBox2, ListBox3, ListBox4, ListBox5, ListBox6, ListBox7, ListBox8}
             pane.ContextMenu = CM
         Next
+        RemoveHandler CM.Popup, AddressOf CM_Popup
+        AddHandler CM.Popup, AddressOf CM_Popup
+    End Sub
+
+    ''' <summary>
+    ''' The device's tap-and-hold first taps the pane and the entry under the stylus: the pane that
+    ''' CM pops up on takes the focus (its GotFocus sets LF) and the entry under the pointer is
+    ''' selected.
+    ''' </summary>
+    Private Shared Sub CM_Popup(ByVal sender As Object, ByVal e As EventArgs)
+        Dim pane As ListBox = CM.SourceControl
+        pane.Focus()
+        Dim n = pane.IndexFromPoint(pane.PointToClient(System.Windows.Forms.Control.MousePosition))
+        If n >= 0 Then pane.SelectedIndex = n
     End Sub
 
 End Class

@@ -48,7 +48,7 @@ Partial Public Class Form1
             ss = Int("&H" & ss)
             xx = " " & WeekDays3(ss)
             t = DateAdd(DateInterval.Minute, Int(t), a)
-            t = Mid(t, 1, 5)
+            t = Format(t, "HH:mm")
             b = t & " Alarm#" & y + 1 & " (" & b & tx & ")" & sp & "Ø"
             If x = 1 Then
                 For z = 7 To 1 Step -1

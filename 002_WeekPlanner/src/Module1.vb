@@ -50,9 +50,9 @@ Module Module1
                 dateEnd = FormatDateTime((oAppointment.End), DateFormat.ShortDate) '29.04.2003
                 kk = DateDiff(DateInterval.Day, dateStr, dateEnd)
                 ' Entries spanning one or more days are skipped here when VersionOS returns 2003
-                ' or 2004, and those spanning more than one day when it returns 2005; readTodayX
-                ' lists multi-day entries separately.
-                If Not (kk >= 1 And (dday = 2003 Or dday = 2004)) AndAlso Not (kk > 1 And dday = 2005) Then
+                ' or 2004, and those spanning more than one day when it returns 2005 or later;
+                ' readTodayX lists multi-day entries separately.
+                If Not (kk >= 1 And (dday = 2003 Or dday = 2004)) AndAlso Not (kk > 1 And dday >= 2005) Then
                     dayt = FormatDateTime((oAppointment.Start), DateFormat.ShortTime)
                     u = FormatDateTime((oAppointment.End), DateFormat.ShortTime)
                     ' Times of all-day entries keep their original format.

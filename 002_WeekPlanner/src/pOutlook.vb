@@ -79,14 +79,14 @@ Module pOutlook
     ''' datex (Sunday to Saturday when first is set). The week view and the day view share it.
     ''' </summary>
     Public Sub wochenGrenzen()
-        ' Example: a Wednesday has Weekday 4, so zc = 4 reaches Sunday and -6 reaches Monday. A
-        ' Sunday (1) uses zc = 0, so it is the last day of its own week.
+        ' Example: a Wednesday has Weekday 4, so zc = 4 reaches Sunday and -6 reaches Monday. When
+        ' first is False a Sunday (1) uses zc = 0, so it is the last day of its own week.
         Dim zc As Object = 8 - Weekday(datex, FirstDayOfWeek.Sunday)
-        If Weekday(datex, FirstDayOfWeek.Sunday) = 1 Then
+        If first = False And Weekday(datex, FirstDayOfWeek.Sunday) = 1 Then
             zc = 0
         End If
-        ' When first is True the window moves one day earlier: it ends on a Saturday and starts on
-        ' the Sunday before it.
+        ' When first is True the window moves one day earlier: it ends on the Saturday after datex
+        ' and starts on the Sunday before it, so a Sunday is the first day of its own week.
         If first = False Then
             sonntag = DateAdd(DateInterval.Day, zc, datex)
             montag = DateAdd(DateInterval.Day, -6, sonntag)
