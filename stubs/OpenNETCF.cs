@@ -45,8 +45,24 @@ namespace OpenNETCF.Windows.Forms
         }
     }
 
+    /// <summary>
+    /// The device's picker raises CloseUp when its drop-down closes on a picked date; Mono's raises
+    /// only DropDown, and gives the focus back to the picker when the drop-down closes.
+    /// </summary>
     public class DateTimePicker : System.Windows.Forms.DateTimePicker
     {
+        bool dropped;
+
+        public DateTimePicker() { DropDown += (sender, e) => dropped = true; }
+
+        protected override void OnGotFocus(EventArgs e)
+        {
+            base.OnGotFocus(e);
+            if (!dropped) return;
+            dropped = false;
+            OnCloseUp(EventArgs.Empty);
+        }
+
         public new DateTimePickerFormat Format
         {
             get => (DateTimePickerFormat)base.Format;

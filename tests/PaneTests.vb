@@ -156,6 +156,10 @@ Public Class PaneTests
     Public Sub DayViewStepsDaysRefreshesAndHasItsOwnNewOpenAndDelete()
         Seed("Dentist", #12/15/2026 9:00:00 AM#, #12/15/2026 10:00:00 AM#)
         Dim lunch = Seed("Lunch", #12/16/2026 12:00:00 PM#, #12/16/2026 1:00:00 PM#)
+        Dim birthday = New OutlookApplication().CreateAppointment()
+        birthday.Subject = "Birthday" : birthday.AllDayEvent = True
+        birthday.Start = #12/15/2026# : birthday.End = #12/16/2026#
+        birthday.Save()
         planner = Start()
         datex = #12/15/2026#
         Dim day As New Form2
@@ -163,14 +167,19 @@ Public Class PaneTests
             day.Show()
             Pump(Function() Power = True)
             Dim subjects = Function() day.ListView1.Items.Cast(Of Forms.ListViewItem).Select(Function(i) i.SubItems(1).Text).ToArray()
-            Assert.Equal({"Dentist"}, subjects())
+            Assert.Equal({"Birthday", "Dentist"}, subjects())
             day.Button2.PerformClick()
             Assert.Equal({"Lunch"}, subjects())
             Assert.Equal(#12/16/2026#, day.DateTimePicker1.Value.Date)
             day.Button1.PerformClick()
-            Assert.Equal({"Dentist"}, subjects())
-            day.DateTimePicker1.Value = #12/16/2026#
-            Raise(day.DateTimePicker1, "OnCloseUp", EventArgs.Empty)
+            Assert.Equal({"Birthday", "Dentist"}, subjects())
+            ' A click on the picker's arrow drops its calendar down (Mono's own, in its field
+            ' month_calendar); a click on a day changes the date and selects it.
+            Raise(day.DateTimePicker1, "OnMouseDown", New Forms.MouseEventArgs(Forms.MouseButtons.Left, 1, day.DateTimePicker1.Width - 5, 5, 0))
+            Dim calendar = DirectCast(GetType(Forms.DateTimePicker).GetField("month_calendar", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(day.DateTimePicker1), Forms.MonthCalendar)
+            Assert.True(calendar.Visible)
+            calendar.SetDate(#12/16/2026#)
+            Raise(calendar, "OnDateSelected", New Forms.DateRangeEventArgs(#12/16/2026#, #12/16/2026#))
             Assert.Equal({"Lunch"}, subjects())
             Seed("Tea", #12/16/2026 4:00:00 PM#, #12/16/2026 5:00:00 PM#)
             day.MenuItem2.PerformClick()

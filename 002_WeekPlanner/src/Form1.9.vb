@@ -339,6 +339,7 @@ Partial Public Class Form1
     ' Modal, so this returns only after the day view closes.
     Dim DayX1 As New Form2
     DayX1.ShowDialog()
+    DayX1.Dispose()
   End Sub
 
   Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2.Tick

@@ -250,10 +250,10 @@ Public Class Form2
             za = ""
             current = FormatDateTime(myitem.Start, DateFormat.ShortDate)
             za = FormatDateTime(myitem.End, DateFormat.ShortDate)
-            ' When VersionOS() returns 2005, the end date of an all-day entry is moved back one
-            ' day. A one-day all-day entry then gives za = current and tage 0, so it is not listed
-            ' as multi-day.
-            If (returnvalue = 2005) And (myitem.AllDayEvent = True) Then
+            ' When VersionOS() returns 2005 or later, the end date of an all-day entry is moved back
+            ' one day. A one-day all-day entry then gives za = current and tage 0, so it is not
+            ' listed as multi-day.
+            If (returnvalue >= 2005) And (myitem.AllDayEvent = True) Then
                 za = DateAdd(DateInterval.Day, -1, za)
             End If
             If Sprache = 0 Then
