@@ -54,7 +54,23 @@ namespace Resco.Controls
         public DateTime Value { get => months.SelectionStart; set => months.SetDate(value); }
 
         /// <summary>Months shown, Width as columns and Height as rows.</summary>
-        public Size CalendarDimensions { get => months.CalendarDimensions; set => months.CalendarDimensions = value; }
+        public Size CalendarDimensions
+        {
+            get => months.CalendarDimensions;
+            set { months.CalendarDimensions = value; FitMonths(); }
+        }
+
+        protected override void OnFontChanged(EventArgs e)
+        {
+            base.OnFontChanged(e);
+            FitMonths();
+        }
+
+        /// <summary>
+        /// Lets the months take the size that they and their font need: Mono's MonthCalendar sizes
+        /// itself to its months only when it is given a new size.
+        /// </summary>
+        void FitMonths() => months.Size = Size.Empty;
 
         /// <summary>Shows the added cells' dates in bold.</summary>
         public void UpdateBoldedDates() => months.BoldedDates = CustomBoldedDates.Select(c => c.Date).ToArray();

@@ -20,6 +20,8 @@ Public Class JahrxTests
             year.Size = New Size(shape(0), shape(1))
             Pump(milliseconds:=50)
             Assert.Equal(New Size(shape(2), shape(3)), year.OutlookMonthCalendar1.CalendarDimensions)
+            Dim months = year.OutlookMonthCalendar1.Controls.OfType(Of System.Windows.Forms.MonthCalendar).Single()
+            Assert.True(months.Width >= shape(2) * months.SingleMonthSize.Width AndAlso months.Height >= shape(3) * months.SingleMonthSize.Height)
             Assert.Equal(New Date(Today.Year, 1, 1), year.OutlookMonthCalendar1.Value)
         Next
     End Sub
@@ -73,6 +75,7 @@ Public Class JahrxTests
         Dim cells = year.OutlookMonthCalendar1.CustomBoldedDates
         Assert.Equal(Enumerable.Range(6, 20).Select(Function(d) New Date(2006, 7, d)), cells.Select(Function(c) c.Date))
         Assert.All(cells.Take(10), Sub(c) Assert.NotNull(c.Image))
+        Assert.Equal(Color.Purple.ToArgb(), DirectCast(cells(0).Image, Bitmap).GetPixel(5, 5).ToArgb())
         Assert.All(cells.Skip(10).Take(6), Sub(c) Assert.Equal(Color.Yellow, c.BackColor))
         Assert.All(cells.Skip(16), Sub(c) Assert.Equal(Color.Tomato, c.BackColor))
     End Sub

@@ -36,7 +36,7 @@ Public Class Jahrx
 
         Dim dateiname As String = symeno.Pfad & "punkt.gif"
 
-        neupunkt = New Bitmap(dateiname)
+        neupunkt = New Bitmap(New Bitmap(dateiname))
 
 
         PictureBox1.Image = neupunkt
