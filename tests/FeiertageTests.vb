@@ -26,25 +26,44 @@ Public Class FeiertageTests
         Assert.Equal(#12/20/2026#, fDatum(easter, 2026, "12/24-00-SO"))
     End Sub
 
+    Private Function Holidays(land As Integer) As Forms.ListView
+        Feiertage.land = land
+        Dim list As New Forms.ListView
+        feiertageX(list)
+        Return list
+    End Function
+
+    Private Function DateOf(list As Forms.ListView, name As String) As Date
+        Return CDate(list.Items.Cast(Of Forms.ListViewItem).Single(Function(i) i.SubItems(2).Text = name).SubItems(1).Text)
+    End Function
+
     <Fact>
     Public Sub HolidaysOfAYearComeInDateOrderForEveryLand()
         Jahr = 2026
         For land = 0 To 5
-            Feiertage.land = land
-            Dim list As New Forms.ListView
-            feiertageX(list)
+            Dim list = Holidays(land)
             Dim dates = list.Items.Cast(Of Forms.ListViewItem).Select(Function(i) CDate(i.SubItems(1).Text)).ToList()
             Assert.True(dates.Count > 10, "land " & land)
             Assert.Equal(dates.OrderBy(Function(d) d), dates)
             Assert.All(dates, Sub(d) Assert.Equal(2026, d.Year))
         Next
-        Feiertage.land = 0
-        Dim german As New Forms.ListView
-        feiertageX(german)
+        Dim german = Holidays(0)
         Dim names = german.Items.Cast(Of Forms.ListViewItem).Select(Function(i) i.SubItems(2).Text).ToList()
         Assert.Equal("Neujahr", names.First())
         Assert.Equal("Silvester", names.Last())
-        Assert.Equal(CStr(#4/5/2026#), german.Items(names.IndexOf("Ostersonntag")).SubItems(1).Text)
+        Assert.Equal(#4/5/2026#, DateOf(german, "Ostersonntag"))
+        Assert.Equal(#4/30/2026#, DateOf(german, "Walpurgisnacht"))
+        Dim french = Holidays(4)
+        Assert.Equal(#5/31/2026#, DateOf(french, "Fête des Mères  (Mothers' day)"))
+        Assert.Equal(#5/14/2026#, DateOf(french, "Ascension   (Ascension Day)"))
+        Assert.Equal(#1/6/2026#, DateOf(Holidays(5), "DIA DE REYES (CHILDRENS DAY)"))
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.Equal("Do", Holidays(0).Items(0).Text)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     <Fact>

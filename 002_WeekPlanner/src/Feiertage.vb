@@ -459,7 +459,7 @@ Module Feiertage
             termine(48, 1) = "Hundstage"
             termine(48, 2) = "07/23"
             termine(49, 1) = "Walpurgisnacht"
-            termine(49, 2) = "05/30"
+            termine(49, 2) = "04/30"
 
         End If
 
@@ -590,7 +590,7 @@ Module Feiertage
             termine(48, 1) = "Hundstage"
             termine(48, 2) = "07/23"
             termine(49, 1) = "Walpurgisnacht"
-            termine(49, 2) = "05/30"
+            termine(49, 2) = "04/30"
             termine(50, 1) = "Berchtoldstag"
             termine(50, 2) = "01/02"
             termine(51, 1) = "Josefstag"
@@ -684,7 +684,7 @@ Module Feiertage
             termine(34, 2) = "07/23"
 
             termine(35, 1) = "Walpurgisnacht"
-            termine(35, 2) = "05/30"
+            termine(35, 2) = "04/30"
 
             termine(36, 1) = "Weißer Sonntag"
             termine(36, 2) = "OSTERN+07"
@@ -743,7 +743,7 @@ Module Feiertage
             termine(10, 2) = "05/01+07+SO"
 
             termine(11, 1) = "Memorial Day"
-            termine(11, 2) = "05/26+00+MO"
+            termine(11, 2) = "05/25+00+MO"
 
             termine(12, 1) = "Flag Day"
             termine(12, 2) = "06/14"
@@ -815,7 +815,7 @@ Module Feiertage
             termine(33, 2) = "06/21"
 
             termine(34, 1) = "Grandparent's Day"
-            termine(34, 2) = "09/01+00+MO"
+            termine(34, 2) = "09/07+00+SO"
 
             termine(35, 1) = "Patriot Day"
             termine(35, 2) = "09/11"
@@ -868,11 +868,11 @@ Module Feiertage
 
 
             termine(7, 1) = "Ascension   (Ascension Day)"
-            termine(7, 2) = "OSTERN-40-MI"
+            termine(7, 2) = "OSTERN+39"
 
 
             termine(8, 1) = "Fête des Mères  (Mothers' day)"
-            termine(8, 2) = "05/31-SO"
+            termine(8, 2) = "05/31-00-SO"
 
 
             termine(9, 1) = "Pentecôte   (Pentecost)"
@@ -883,7 +883,7 @@ Module Feiertage
             termine(10, 2) = "OSTERN+50"
 
             termine(11, 1) = "Fête des Pères  (Fathers' Day)"
-            termine(11, 2) = "06/01+14&SO"
+            termine(11, 2) = "06/15+00+SO"
 
 
             termine(12, 1) = "Fête Nationale  (Bastille Day)"
@@ -899,18 +899,18 @@ Module Feiertage
             termine(15, 2) = "11/11"
 
             termine(16, 1) = "Noël    (Christmas Day)"
-            termine(16, 2) = "12/24"
+            termine(16, 2) = "12/25"
 
             termine(17, 1) = "Heure d'été (Daylight Summer Time Begins (+1h))"
-            termine(17, 2) = "03/31-SO"
+            termine(17, 2) = "03/31-00-SO"
 
             termine(18, 1) = "Heure d'hiver (Daylight Summer Time Ends (-1h))"
-            termine(18, 2) = "10/31-SO"
+            termine(18, 2) = "10/31-00-SO"
 
             termine(19, 1) = "Printemps (First Day of Spring)"
             termine(19, 2) = "03/21"
             termine(20, 1) = "Eté (First Day of Summer)"
-            termine(20, 2) = "03/31-SO"
+            termine(20, 2) = "06/21"
             termine(21, 1) = "Automne (First Day of Autumn)"
             termine(21, 2) = "09/23"
             termine(22, 1) = "Hiver (First day of Winter)"
@@ -928,7 +928,7 @@ Module Feiertage
             termine(1, 2) = "01/01"
 
             termine(2, 1) = "DIA DE REYES (CHILDRENS DAY)"
-            termine(2, 2) = "06/01"
+            termine(2, 2) = "01/06"
 
             termine(3, 1) = "SAN JOSE (SAINT JOSEPH / FATHERS' DAY)"
             termine(3, 2) = "03/19"
@@ -1009,7 +1009,7 @@ Module Feiertage
             termine(28, 2) = "12/03"
 
             termine(29, 1) = "MIERCOLES DE CENIZA (ASH WEDNESDAY)"
-            termine(29, 2) = "OSTERN-40"
+            termine(29, 2) = "OSTERN-46"
 
             termine(30, 1) = "DOMINGO DE RESURRECCION (EASTER SUNDAY)"
             termine(30, 2) = "OSTERN"
@@ -1051,7 +1051,7 @@ Module Feiertage
             termine(ld, 4) = timeline
 
             termine(ld, 3) = Year(CDate(timeline)) & monatx & tagx
-            termine(ld, 0) = Mid(WeekdayName(Weekday(CDate(timeline), FirstDayOfWeek.Sunday), False, FirstDayOfWeek.System), 1, 2)
+            termine(ld, 0) = Mid(WeekdayName(Weekday(CDate(timeline), FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), 1, 2)
             ix(ld) = 0
 
             ' The first pass fills 0 to 50 of the bar. Only even values are written, to limit
@@ -1073,7 +1073,7 @@ Module Feiertage
             listview.Items.Add(itemX)
 
             itemX.ImageIndex = 0
-            itemX.Text = Mid(WeekdayName(Weekday(CDate(termine(minItemC, 4)), FirstDayOfWeek.Sunday), False, FirstDayOfWeek.System), 1, 2)
+            itemX.Text = Mid(WeekdayName(Weekday(CDate(termine(minItemC, 4)), FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), 1, 2)
             itemX.SubItems.Add(CStr(termine(minItemC, 4)))
             itemX.SubItems.Add(CStr(termine(minItemC, 1)))
             'ProgressBar
@@ -1202,10 +1202,10 @@ Module Feiertage
             End If
 
             'listview   wochentage aus dem jeweiligen Datum ermitteln
-            Dim weektag As String = Mid(WeekdayName(Weekday(newmoonX, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.System), 1, 2)
-            Dim zunehmendX As String = Mid(WeekdayName(Weekday(mondspalte_2, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.System), 1, 2)
-            Dim vollmondX As String = Mid(WeekdayName(Weekday(mondspalte_3, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.System), 1, 2)
-            Dim abnehmendX As String = Mid(WeekdayName(Weekday(mondspalte_4, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.System), 1, 2)
+            Dim weektag As String = Mid(WeekdayName(Weekday(newmoonX, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), 1, 2)
+            Dim zunehmendX As String = Mid(WeekdayName(Weekday(mondspalte_2, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), 1, 2)
+            Dim vollmondX As String = Mid(WeekdayName(Weekday(mondspalte_3, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), 1, 2)
+            Dim abnehmendX As String = Mid(WeekdayName(Weekday(mondspalte_4, FirstDayOfWeek.Sunday), False, FirstDayOfWeek.Sunday), 1, 2)
 
             'RestTage ermitteln
             Dim dx1 As String = CStr(DateDiff(DateInterval.Day, newmoonX, DateSerial(CInt(Jahr), 12, 31)))
