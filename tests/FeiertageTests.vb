@@ -57,6 +57,9 @@ Public Class FeiertageTests
         Assert.Equal(#5/31/2026#, DateOf(french, "Fête des Mères  (Mothers' day)"))
         Assert.Equal(#5/14/2026#, DateOf(french, "Ascension   (Ascension Day)"))
         Assert.Equal(#1/6/2026#, DateOf(Holidays(5), "DIA DE REYES (CHILDRENS DAY)"))
+        Jahr = 2022
+        Assert.Equal(#11/8/2022#, DateOf(Holidays(3), "Election Day"))
+        Jahr = 2026
         Dim culture = Threading.Thread.CurrentThread.CurrentCulture
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
         Try
@@ -70,6 +73,8 @@ Public Class FeiertageTests
     Public Sub MoonPhasesOfAYearRunInQuarters()
         Jahr = 2026
         Sprache = 1
+        ' The French table, built before, has fewer rows than the year has phases.
+        Holidays(4)
         Dim list As New Forms.ListView
         mondphase(list)
         Dim phases = list.Items.Cast(Of Forms.ListViewItem).Select(Function(i) i.SubItems(2).Text).ToList()

@@ -108,6 +108,13 @@ Public Class PaneTests
         Assert.Empty(planner.ListBox5.Items)
         Assert.Equal({"09:00 Dentist"}, Entries(planner.ListBox6))
         Assert.Equal({#12/15/2026 9:00:00 AM#, #12/18/2026 9:00:00 AM#}, Appointments().Select(Function(a) a.Start).OrderBy(Function(d) d))
+        ' The store is held elsewhere while the copy is saved, so the save gives up after 10
+        ' seconds; the cut entry stays.
+        Menu(planner.ListBox6, 0, 7)
+        Dim held As New FileStream(store, FileMode.Open, FileAccess.Read, FileShare.Read)
+        Threading.Tasks.Task.Delay(15000).ContinueWith(Sub(t) held.Dispose())
+        Menu(planner.ListBox7, -1, 9)
+        Assert.Equal({#12/15/2026 9:00:00 AM#, #12/18/2026 9:00:00 AM#}, Appointments().Select(Function(a) a.Start).OrderBy(Function(d) d))
     End Sub
 
     <Fact>

@@ -26,8 +26,14 @@ Public Class WeekRuleTests
             Assert.Equal(1, WocheX(#1/4/2027#))
             Sprache = 1
             Assert.Equal(2, WocheX(#1/4/2027#))
+            Assert.Equal(53, WocheY(#1/1/2027#))
         Finally
             readSprache()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub NewEntryTimesInTwelveHours()
+        Assert.Equal("02:05 PM", convertzeit("14:05"))
     End Sub
 End Class

@@ -156,6 +156,18 @@ Public Class WeekTests
         Assert.Equal({"255", "0", "0"}, File.ReadAllLines(Path.Combine(Folder, "color.dat")).Take(3))
         Assert.Equal(Color.Red.ToArgb(), planner.ListBox2.BackColor.ToArgb())
         Assert.Equal(Color.White.ToArgb(), planner.ListBox3.BackColor.ToArgb())
+        ' A cancelled colour dialog keeps the colour, whatever the dialog held from before. Modal
+        ' answers Mono's dialog window only the first time it shows, so the second is a new one's.
+        planner.MenuItem37.PerformClick()
+        planner.ColorDialog1.Color = Color.Green
+        Modal(Sub() planner.Button20.PerformClick(), Function(window) Forms.DialogResult.Cancel)
+        Assert.Equal({"255", "255", "255"}, File.ReadAllLines(Path.Combine(Folder, "color.dat")).Skip(3).Take(3))
+        Finish(planner)
+        planner = Start()
+        planner.MenuItem37.PerformClick()
+        planner.ColorDialog1.Color = Color.Green
+        Modal(Sub() planner.Button17.PerformClick(), Function(window) Forms.DialogResult.Cancel)
+        Assert.Equal(Color.White.ToArgb(), ffh.ToArgb())
         ffh = Color.Yellow
         planner.MenuItem37.PerformClick()
         planner.RadioButton1.Checked = True
@@ -216,6 +228,10 @@ Public Class WeekTests
         planner.ComboBox4.Text = "Home"
         planner.Button12.PerformClick()
         Assert.Equal({"09:00 Home task"}, Entries(planner.ListBox4))
+        Appointments().Single(Function(a) a.Categories = "Home").Delete()
+        planner.MenuItem14.PerformClick()
+        planner.Button14.PerformClick()
+        Assert.Equal({"*.*", "Work"}, planner.ComboBox4.Items.Cast(Of String))
     End Sub
 
     <Fact>

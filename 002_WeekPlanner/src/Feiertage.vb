@@ -764,7 +764,7 @@ Module Feiertage
             termine(17, 2) = "10/31"
 
             termine(18, 1) = "Election Day"
-            termine(18, 2) = "11/01+00+DI"
+            termine(18, 2) = "11/02+00+DI"
 
             termine(19, 1) = "Veteran's Day"
             termine(19, 2) = "11/11"
@@ -1098,7 +1098,7 @@ Module Feiertage
 
     ''' <summary>
     ''' Lists the year's moon phases in quarter-cycle steps, counted from the paschal full moon. The
-    ''' rows are also written into termine, overwriting holiday rows from row 1 upward.
+    ''' rows are also written into termine, in place of the holiday rows, from row 1 upward.
     ''' </summary>
     Sub mondphase(ByVal listview As ListView)
         On Error Resume Next
@@ -1135,6 +1135,9 @@ Module Feiertage
         Dim newmoon As Object = 0
 
         maxy = 50
+        ' A year has at most 50 quarter phases; termine is sized for them, whichever holiday
+        ' table was built before.
+        ReDim termine(maxy, 5)
         Dim dd = getFirstDayFormat()
 
         ' The loop makes 14 steps, from 118.12 days before the paschal full moon to 265.77 days
@@ -1216,10 +1219,9 @@ Module Feiertage
             Dim abnehmend_4 As String = CStr(DateDiff(DateInterval.Day, mondspalte_4, DateSerial(CInt(Jahr), 12, 31)))
 
             'listview   erste Station
-            If DateDiff(DateInterval.Day, newmoonX, CDate("01/01/" & Jahr)) < 0 And CDbl(dx1) > 0 Then
-                ' Only dates strictly after 1 January and strictly before 31 December reach this
-                ' point. "01/01/" & Jahr reads the same whether the culture puts the day or the
-                ' month first.
+            If DateDiff(DateInterval.Day, newmoonX, CDate("01/01/" & Jahr)) <= 0 And CDbl(dx1) >= 0 Then
+                ' Only dates from 1 January to 31 December reach this point. "01/01/" & Jahr reads
+                ' the same whether the culture puts the day or the month first.
                 newmoon += 1
                 termine(newmoon, 1) = datum1
                 termine(newmoon, 2) = vollmond
@@ -1244,7 +1246,7 @@ Module Feiertage
 
 
             'listview   zuneh_2
-            If DateDiff(DateInterval.Day, mondspalte_2, CDate("01/01/" & Jahr)) < 0 And CDbl(zuneh_2) > 0 Then
+            If DateDiff(DateInterval.Day, mondspalte_2, CDate("01/01/" & Jahr)) <= 0 And CDbl(zuneh_2) >= 0 Then
                 newmoon += 1
                 termine(newmoon, 1) = datum2
                 ' The quarter after a full moon is the last quarter, and the next quarter is the
@@ -1265,7 +1267,7 @@ Module Feiertage
 
 
             'listview  voll_3
-            If DateDiff(DateInterval.Day, mondspalte_3, CDate("01/01/" & Jahr)) < 0 And CDbl(voll_3) > 0 Then
+            If DateDiff(DateInterval.Day, mondspalte_3, CDate("01/01/" & Jahr)) <= 0 And CDbl(voll_3) >= 0 Then
 
                 newmoon += 1
                 termine(newmoon, 1) = datum3
@@ -1281,7 +1283,7 @@ Module Feiertage
             End If
 
             'listview   abnehmend_4
-            If DateDiff(DateInterval.Day, mondspalte_4, CDate("01/01/" & Jahr)) < 0 And CDbl(abnehmend_4) > 0 Then
+            If DateDiff(DateInterval.Day, mondspalte_4, CDate("01/01/" & Jahr)) <= 0 And CDbl(abnehmend_4) >= 0 Then
                 newmoon += 1
                 termine(newmoon, 1) = datum4
                 termine(newmoon, 2) = zunehmend
@@ -1295,7 +1297,7 @@ Module Feiertage
                 itemX.SubItems.Add(zunehmend)
             End If
 
-            Dim prozent As Object = CInt((newmoon * 100) / maxx)
+            Dim prozent As Object = CInt((newmoon * 100) / maxy)
             Dim mod2 As Object = prozent Mod 1
             If mod2 = 0 Then PX2.Value = prozent
 

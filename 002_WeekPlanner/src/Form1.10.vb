@@ -135,6 +135,7 @@ Partial Public Class Form1
         ' "*.*" stands for no category filter, and Timer5 treats it that way.
         ComboBox4.Items.Add("*.*")
         Dim ix As Object
+        ttx2 = ""
         For ix = 1 To vcx Step 1
             ttx = vc(ix)
             ' After sorting, equal category strings are next to each other, so comparing each one
@@ -353,8 +354,9 @@ Partial Public Class Form1
         Dim users As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Microsoft\Clock\", True)
         Dim y = users.SubKeyCount - 1
         ' Clock subkeys are named 0 to SubKeyCount - 1 and opened by that number. The list numbers
-        ' them from 1.
+        ' them from 1. Each key is closed before the next one is opened.
         For i = 0 To y
+            users.Close()
             users = Registry.LocalMachine.OpenSubKey("Software\Microsoft\Clock\" & i, True)
             Dim username As Byte() = CType(users.GetValue("AlarmTime"), Byte())
             Dim status As Byte() = CType(users.GetValue("AlarmFlags"), Byte())
@@ -385,6 +387,7 @@ Partial Public Class Form1
             Dim t = y2 & "#" & (i + 1) & " " & x & xxx2
             ListBox10.Items.Add(t)
         Next
+        users.Close()
     End Sub
 
 End Class

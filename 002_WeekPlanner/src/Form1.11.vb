@@ -251,9 +251,8 @@ Partial Public Class Form1
         On Error Resume Next
         ColorDialog1.AllowFullOpen = True
         ColorDialog1.AnyColor = False
-        ' The dialog result is not checked, so closing the dialog without choosing still applies
-        ' whatever Color holds.
-        ColorDialog1.ShowDialog()
+        ' A cancelled dialog leaves the colour as it was.
+        If ColorDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
         ffh = ColorDialog1.Color
         Button17.BackColor = ffh
         speichern()
@@ -262,9 +261,8 @@ Partial Public Class Form1
     Private Sub Button18_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button18.Click
         ColorDialog1.AllowFullOpen = True
         ColorDialog1.AnyColor = True
-        ' The dialog result is not checked here either, so ffv takes whatever Color holds after
-        ' closing.
-        ColorDialog1.ShowDialog()
+        ' A cancelled dialog leaves the colour as it was.
+        If ColorDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
         ffv = ColorDialog1.Color
         Button18.BackColor = ffv
         speichern()
@@ -382,7 +380,7 @@ Partial Public Class Form1
         On Error Resume Next
         ColorDialog1.AllowFullOpen = True
         ColorDialog1.AnyColor = False
-        ColorDialog1.ShowDialog()
+        If ColorDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 
         farbei(ColorDialog1.Color, 1)
 
@@ -393,7 +391,7 @@ Partial Public Class Form1
         On Error Resume Next
         ColorDialog1.AllowFullOpen = True
         ColorDialog1.AnyColor = False
-        ColorDialog1.ShowDialog()
+        If ColorDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 
         farbei(ColorDialog1.Color, 2)
 
@@ -404,7 +402,7 @@ Partial Public Class Form1
         On Error Resume Next
         ColorDialog1.AllowFullOpen = True
         ColorDialog1.AnyColor = False
-        ColorDialog1.ShowDialog()
+        If ColorDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 
         farbei(ColorDialog1.Color, 3)
 
@@ -415,7 +413,7 @@ Partial Public Class Form1
         On Error Resume Next
         ColorDialog1.AllowFullOpen = True
         ColorDialog1.AnyColor = False
-        ColorDialog1.ShowDialog()
+        If ColorDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 
         farbei(ColorDialog1.Color, 4)
 
@@ -425,7 +423,7 @@ Partial Public Class Form1
         On Error Resume Next
         ColorDialog1.AllowFullOpen = True
         ColorDialog1.AnyColor = False
-        ColorDialog1.ShowDialog()
+        If ColorDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 
         farbei(ColorDialog1.Color, 5)
 
@@ -436,7 +434,7 @@ Partial Public Class Form1
         On Error Resume Next
         ColorDialog1.AllowFullOpen = True
         ColorDialog1.AnyColor = False
-        ColorDialog1.ShowDialog()
+        If ColorDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 
         farbei(ColorDialog1.Color, 6)
     End Sub
@@ -445,7 +443,7 @@ Partial Public Class Form1
         On Error Resume Next
         ColorDialog1.AllowFullOpen = True
         ColorDialog1.AnyColor = False
-        ColorDialog1.ShowDialog()
+        If ColorDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 
         farbei(ColorDialog1.Color, 7)
     End Sub
@@ -454,7 +452,7 @@ Partial Public Class Form1
         On Error Resume Next
         ColorDialog1.AllowFullOpen = True
         ColorDialog1.AnyColor = False
-        ColorDialog1.ShowDialog()
+        If ColorDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 
         farbei(ColorDialog1.Color, 8)
     End Sub

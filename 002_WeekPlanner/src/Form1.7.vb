@@ -22,7 +22,9 @@ Partial Public Class Form1
         Dim key As RegistryKey
         Dim ss
         key = LocalMachine.OpenSubKey("Software\Microsoft\Clock\", True)
+        ' Each key is closed before the next one is opened, the last one after the loop.
         For y = 0 To key.SubKeyCount - 1
+            key.Close()
             key = LocalMachine.OpenSubKey("Software\Microsoft\Clock\" & y, True)
             Dim c() As Byte
             Dim d() As Byte
@@ -76,6 +78,7 @@ Partial Public Class Form1
                 Next
             End If
         Next
+        key.Close()
     End Sub
     Public Sub battery()
         On Error Resume Next
@@ -114,7 +117,7 @@ Partial Public Class Form1
         If volt = 0 Then t = ""
         If sprache = 0 Then Label11.Text = "Akku: " & batti & "% " & Charger & t
         If sprache = 1 Then Label11.Text = "Battery: " & batti & "% " & Charger & t
-        If sprache = 1 Or batts = False Then Exit Sub
+        If batts = False Then Exit Sub
         Dim key As RegistryKey = LocalMachine.OpenSubKey("Software\Telvotra", True)
         Dim o
         o = key.GetValue("Batt")

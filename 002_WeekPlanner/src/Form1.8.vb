@@ -109,6 +109,7 @@ Partial Public Class Form1
             Dim appt As Appointment
             appt = myOutlookApp.GetItemFromOid(oid, ItemType.Appointment)
             appt.Display()
+            appt.Dispose() : myOutlookApp.Dispose()
             appt = Nothing
             ItemType = Nothing
             myOutlookApp = Nothing
@@ -172,6 +173,8 @@ Partial Public Class Form1
             If p = 7 Then GoTo jump ' Nein
         End If
         appt.Delete()
+        ' An entry that could not be fetched or deleted keeps its row.
+        If Err.Number <> 0 Then GoTo jump
         ' itp was read before the prompts, so the row removed is the one selected when the menu
         ' opened.
         itm.Items.RemoveAt(itp) : cacheinit()
@@ -205,7 +208,7 @@ jump:   appt.Dispose()
         myserie = Mid(st, 1, o - 2)
         oid = Mid(st, o, 30)
 
-        If oid = "" Then Exit Sub
+        If oid = "" Then myOutlookApp.Dispose() : Exit Sub
         appt = myOutlookApp.GetItemFromOid(oid, ItemType.Appointment)
         a = appt.Subject
 
@@ -222,6 +225,7 @@ jump:   appt.Dispose()
             appt.Save()
         End If
         cacheset()
+        appt.Dispose() : myOutlookApp.Dispose()
     End Sub
 
     Private Sub cmenuItem4_Click(ByVal sender As Object, ByVal e As EventArgs)

@@ -50,9 +50,9 @@ Partial Public Class Form1
     nappointment.ReminderOptions = ap.ReminderOptions
     nappointment.AllDayEvent = ap.AllDayEvent
     nappointment.Start = CDate(xn) : nappointment.End = CDate(L) : nappointment.Save()
-    ' The source is deleted only after the new item is saved. Clearing cut and oidx stops a second
-    ' paste from deleting again.
-    If cut = True Then
+    ' The source is deleted only after the new item is built and saved without an error. Clearing
+    ' cut and oidx stops a second paste from deleting again.
+    If cut = True And Err.Number = 0 Then
       ap.Delete()
       cut = False : oidx = ""
     End If

@@ -136,8 +136,9 @@ Public Class Form2
             Dim days As Object = DateDiff("d", current, cur)
             returnvalue = myitem.Subject
             ' Entries with an empty subject, or spanning more than one calendar day, get no row
-            ' here. Multi-day entries of the week come from readTodayAll instead.
-            If returnvalue = "" Or days > 1 Then
+            ' here, nor timed entries that end on the next day. Multi-day entries of the week come
+            ' from readTodayAll instead.
+            If returnvalue = "" Or days > 1 Or (days = 1 And myitem.AllDayEvent = False) Then
             Else
                 If current <> cur Then
                     datei = VB.Day(current) & "-" & VB.Day(cur)

@@ -313,7 +313,7 @@ Module Module1
             Else
                 YearStart -= 2
             End If
-            WocheY = DateDiff(DateInterval.Day, DateAdd(DateInterval.Year, -1, DateSerial(Year(Thisdate) - 1, 1, YearStart)), Thisdate) \ 7 + 1
+            WocheY = DateDiff(DateInterval.Day, DateSerial(Year(Thisdate) - 1, 1, YearStart), Thisdate) \ 7 + 1
         Else
             ' For example, 8 January 2015 is 10 days after 29 December 2014, and 10 \ 7 + 1 gives
             ' week 2.

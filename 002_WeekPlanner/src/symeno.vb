@@ -137,8 +137,8 @@ Module symeno
         Dim fu = datei12(dateipfad)
         Dim lv = Len(datei3(dateipfad))
         ' The name is the file part minus the extension and its dot. For example, "Test.exe" gives
-        ' fu = "Test.exe" and lv = 3, so "T" & Mid(fu, 2, 3) = "Test".
-        Dim ne = Left(fu, 1) & Mid(fu, 2, Len(fu) - lv - 2)
+        ' fu = "Test.exe" and lv = 3, so "T" & Mid(fu, 2, 3) = "Test"; "Test" has no dot to drop.
+        Dim ne = Left(fu, 1) & Mid(fu, 2, Len(fu) - lv - IIf(lv = 0, 1, 2))
         If ne = " " Then ne = ""
         datei8 = ne
     End Function
@@ -396,19 +396,20 @@ Module symeno
         ' Today's short date is prepended so Hour can parse a bare time text. For example "14:30"
         ' gives hour 14 and "02:30 PM", while "09:15" keeps its own text and becomes "09:15 AM".
         Dim xxx = Hour(FormatDateTime(Now, 2) & " " & zeit)
+        If xxx = 0 And zeit <> "" Then convertzeit = "12:" & Format(Minute(zeit), "00") & " AM"
         If xxx > 0 And xxx < 12 Then convertzeit = zeit & " AM"
-        If xxx = 12 Then convertzeit = "12:" & Minute(zeit) & " PM"
-        If xxx = 13 Then convertzeit = "01:" & Minute(zeit) & " PM"
-        If xxx = 14 Then convertzeit = "02:" & Minute(zeit) & " PM"
-        If xxx = 15 Then convertzeit = "03:" & Minute(zeit) & " PM"
-        If xxx = 16 Then convertzeit = "04:" & Minute(zeit) & " PM"
-        If xxx = 17 Then convertzeit = "05:" & Minute(zeit) & " PM"
-        If xxx = 18 Then convertzeit = "06:" & Minute(zeit) & " PM"
-        If xxx = 19 Then convertzeit = "07:" & Minute(zeit) & " PM"
-        If xxx = 20 Then convertzeit = "08:" & Minute(zeit) & " PM"
-        If xxx = 21 Then convertzeit = "09:" & Minute(zeit) & " PM"
-        If xxx = 22 Then convertzeit = "10:" & Minute(zeit) & " PM"
-        If xxx = 23 Then convertzeit = "11:" & Minute(zeit) & " PM"
+        If xxx = 12 Then convertzeit = "12:" & Format(Minute(zeit), "00") & " PM"
+        If xxx = 13 Then convertzeit = "01:" & Format(Minute(zeit), "00") & " PM"
+        If xxx = 14 Then convertzeit = "02:" & Format(Minute(zeit), "00") & " PM"
+        If xxx = 15 Then convertzeit = "03:" & Format(Minute(zeit), "00") & " PM"
+        If xxx = 16 Then convertzeit = "04:" & Format(Minute(zeit), "00") & " PM"
+        If xxx = 17 Then convertzeit = "05:" & Format(Minute(zeit), "00") & " PM"
+        If xxx = 18 Then convertzeit = "06:" & Format(Minute(zeit), "00") & " PM"
+        If xxx = 19 Then convertzeit = "07:" & Format(Minute(zeit), "00") & " PM"
+        If xxx = 20 Then convertzeit = "08:" & Format(Minute(zeit), "00") & " PM"
+        If xxx = 21 Then convertzeit = "09:" & Format(Minute(zeit), "00") & " PM"
+        If xxx = 22 Then convertzeit = "10:" & Format(Minute(zeit), "00") & " PM"
+        If xxx = 23 Then convertzeit = "11:" & Format(Minute(zeit), "00") & " PM"
     End Function
     Public Sub showStart(ByVal Wert As Boolean, ByVal Form As Form)
         Dim hndL As Object
@@ -437,6 +438,7 @@ Module symeno
             HWND = test
         End With
 
+        pos = &H3 ' SWP_NOSIZE Or SWP_NOMOVE: only the windows' order changes.
         erg = SetWindowPos(HWND, aktHWND, 0, 0, 0, 0, pos)
 
         cs = "DesktopExplorerWindow"
