@@ -31,9 +31,10 @@ Module Module1
         Select Case croutine
             Case "new"
                 If Sprache = 0 Then x = "Neu..." Else x = "New..."
-                ' Only the date part is kept. The time becomes 8 AM here and 4 PM for the end.
-                Dim start As Date = FormatDateTime(cstart, DateFormat.ShortDate) + " 08:00:00 AM"
-                Dim ende As Date = FormatDateTime(cende, DateFormat.ShortDate) + " 04:00:00 PM"
+                ' Only the date part is kept. The time becomes 8 AM here and 4 PM for the end,
+                ' written in 24 hours, which every culture reads.
+                Dim start As Date = FormatDateTime(cstart, DateFormat.ShortDate) + " 08:00:00"
+                Dim ende As Date = FormatDateTime(cende, DateFormat.ShortDate) + " 16:00:00"
                 m = o.CreateAppointment()
                 m.Subject = x
                 m.Start = start
