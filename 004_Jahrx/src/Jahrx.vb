@@ -49,6 +49,7 @@ Public Class Jahrx
         g.DrawLine(pen, 0, 0, 22, 17)
 
         g.FillEllipse(farbe, 3, 3, 5, 5)
+        g.Dispose() : pen.Dispose() : farbe.Dispose()
 
 
         Dim n1, n2 As Object
@@ -184,6 +185,8 @@ Public Class Jahrx
             Me.OutlookMonthCalendar1.CalendarDimensions = newDays
 
         End If
+        ' The small font is kept only where the calendar took it.
+        If Me.OutlookMonthCalendar1.Font IsNot newFont Then newFont.Dispose()
 
     End Sub
 
