@@ -39,8 +39,8 @@ namespace InTheHand.Mapi
             GCHandle ppProps = GCHandle.Alloc(IntPtr.Zero, GCHandleType.Pinned);
             try
             {
-                this.Invoke(20, new object[]{pProps, 0, 
-                    cValues, ppProps});
+                ComMarshal.ThrowExceptionForHR(this.Invoke(20, new object[]{pProps, 0, 
+                    cValues, ppProps}));
 
                 Property[] Props = new Property[(Int32)cValues.Target];
                 IntPtr pProp = (IntPtr)ppProps.Target;
@@ -99,8 +99,8 @@ namespace InTheHand.Mapi
             GCHandle handle = GCHandle.Alloc(buffer, GCHandleType.Pinned);
             try
             {
-                this.Invoke(32, new object[]{props.Length, handle,
-                    IntPtr.Zero});
+                ComMarshal.ThrowExceptionForHR(this.Invoke(32, new object[]{props.Length, handle,
+                    IntPtr.Zero}));
             }
             finally
             {

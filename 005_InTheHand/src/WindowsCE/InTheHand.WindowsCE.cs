@@ -233,7 +233,7 @@ namespace InTheHand.WindowsCE
                           int size = System.BitConverter.ToInt32(value, 8);
                           System.IntPtr ptr = new System.IntPtr(System.BitConverter.ToInt32(value, 12));
                           byte[] bytes = new byte[size];
-                          System.Runtime.InteropServices.Marshal.PtrToStructure(ptr, bytes);
+                          System.Runtime.InteropServices.Marshal.Copy(ptr, bytes, 0, size);
                           m_value = bytes;
                           break;
                       case CeDbType.String:

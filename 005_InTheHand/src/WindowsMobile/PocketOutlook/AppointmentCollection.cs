@@ -26,10 +26,8 @@ namespace InTheHand.WindowsMobile.PocketOutlook
             set
             {
                 base.Invoke(64, new object[] { value });
-                // Only turning recurrences off raises a Reset, so a bound list reloads its rows;
-                // turning them on raises no notification here.
-                if (value == false)
-                    OnListChanged(new System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.Reset, this.Count));
+                // Turning recurrences on or off raises a Reset, so a bound list reloads its rows.
+                OnListChanged(new System.ComponentModel.ListChangedEventArgs(System.ComponentModel.ListChangedType.Reset, this.Count));
             }
         }
 

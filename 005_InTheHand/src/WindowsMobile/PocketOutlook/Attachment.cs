@@ -154,13 +154,11 @@ namespace InTheHand.WindowsMobile.PocketOutlook
         #region IList Members
 
         /// <summary>
-        /// Returns the index of the first equal item, which for a duplicate is not the slot just
-        /// filled. Adding a to [a] returns 0 although the new item sits at 1.
+        /// Returns the slot just filled, also for a duplicate.
         /// </summary>
         int IList.Add(object value)
         {
-            attachmentList.Add(value);
-            return attachmentList.IndexOf(value);
+            return attachmentList.Add(value);
         }
 
         void IList.Remove(object value)
@@ -374,7 +372,7 @@ namespace InTheHand.WindowsMobile.PocketOutlook
                 // Each call opens a new stream that the caller owns and must close.
                 if (attachment == null)
                 {
-                    return new FileStream(filename, System.IO.FileMode.Open);
+                    return new FileStream(filename, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite);
                 }
                 else
                 {

@@ -1861,15 +1861,14 @@ namespace InTheHand.WindowsMobile.PocketOutlook
                 // The unmanaged copy must stay allocated until this call returns, which is why it
                 // is freed only afterwards.
                 int hr = this.IContact.set_BodyInk(p);
-                // When this throws, the lines after it do not run. Neither the HGlobal block nor
-                // the blob is released on that path.
-                ComMarshal.ThrowExceptionForHR(hr);
                 // The block is freed only after the interface has read it.
                 ComMarshal.FreeHGlobal(p);
 
                 // This disposes the blob only after its unmanaged copy has been handed off and
                 // freed.
                 blob.Dispose();
+                // A failing HRESULT throws only once both are released.
+                ComMarshal.ThrowExceptionForHR(hr);
             }
         }
 

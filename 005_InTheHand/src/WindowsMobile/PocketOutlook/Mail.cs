@@ -91,6 +91,10 @@ namespace InTheHand.WindowsMobile.PocketOutlook
         {
             Int32 objType = 0;
             IntPtr pMessage = IntPtr.Zero;
+            // A message that is still open, such as the one the base constructor opened, is
+            // released before the next one takes its place.
+            if (message != null)
+                message.Dispose();
             OutlookSession.msess.OpenEntry(16, id.mapiId, IntPtr.Zero,
                 0, ref objType, ref pMessage);
             message = new MapiMessage(pMessage);
@@ -215,8 +219,7 @@ namespace InTheHand.WindowsMobile.PocketOutlook
         /// </summary>
         public void Update()
         {
-            // RemoveId at the end leaves ItemId null, so each Update after the first one takes
-            // this create branch again.
+            // Only the first Update creates the message; later ones open it again by its ItemId.
             if (this.ItemId == null)
             {
                 CreateNativeMessage(OutlookSession.msess.EmailAccounts[0].Drafts.folder);
@@ -246,8 +249,6 @@ namespace InTheHand.WindowsMobile.PocketOutlook
             SavePropertiesToNativeObject();
 
             CloseNativeMessage();
-
-            RemoveId();
         }
 
 
@@ -513,6 +514,7 @@ namespace InTheHand.WindowsMobile.PocketOutlook
                         hasMoreData = false;
                     }
                 }
+                disp.Dispose();
             }
 
         }

@@ -57,10 +57,11 @@ namespace InTheHand.WindowsMobile.PocketOutlook
         void IList.Clear()
         {
             // Each item is disposed right after Delete so its COM reference is released while the
-            // loop goes on.
-            foreach (PimItem p in this)
+            // loop goes on. The loop runs from the last item down, since each delete moves the
+            // items after it down one place.
+            for (int i = this.Count - 1; i >= 0; i--)
             {
-                using (p)
+                using (PimItem p = this[i])
                 {
                     p.Delete();
                 }
@@ -162,8 +163,7 @@ namespace InTheHand.WindowsMobile.PocketOutlook
         #region Constructor/Disposer
 
         /// <summary>
-        /// The collection subscribes to the static session events and never unsubscribes, so the
-        /// session keeps it referenced for as long as those events exist.
+        /// The collection subscribes to the static session events until it is disposed.
         /// </summary>
         internal PimItemCollection(Folder parent, ItemType tItemType, ref IntPtr pIPOutlookItemCollection)
             : base(pIPOutlookItemCollection)
@@ -181,6 +181,9 @@ namespace InTheHand.WindowsMobile.PocketOutlook
             {
                 if (disposing)
                 {
+                    OutlookSession.ItemAdd -= new PimEventHandler(m_application_ItemAdd);
+                    OutlookSession.ItemChange -= new PimEventHandler(m_application_ItemChange);
+                    OutlookSession.ItemRemove -= new PimEventHandler(m_application_ItemRemove);
                     this.mFolder = null;
                 }
                 base.Dispose(disposing);
@@ -484,9 +487,12 @@ namespace InTheHand.WindowsMobile.PocketOutlook
                     return (new PropertyDescriptorCollection(null)); ;
             }
 
-            // Removing entries while enumerating the same collection may fail or skip entries,
-            // depending on how the descriptor collection handles enumeration.
-            foreach (PropertyDescriptor prop in props)
+            // The type's own descriptors are read-only, so the entries are removed from a copy
+            // while the original is enumerated.
+            PropertyDescriptor[] all = new PropertyDescriptor[props.Count];
+            props.CopyTo(all, 0);
+            props = new PropertyDescriptorCollection(all);
+            foreach (PropertyDescriptor prop in all)
             {
                 switch (prop.Name)
                 {

@@ -378,7 +378,8 @@ namespace InTheHand.WindowsMobile.PocketOutlook
                 case IDType.PoomID:
                     return poomId.ToString(CultureInfo.InvariantCulture);
                 case IDType.MapiID:
-                    return new Guid(mapiId).ToString();
+                    // Entry ids of another length than a Guid's are shown as hex bytes.
+                    return mapiId.Length == 16 ? new Guid(mapiId).ToString() : BitConverter.ToString(mapiId);
 
 #endif
                 default:
@@ -393,7 +394,11 @@ namespace InTheHand.WindowsMobile.PocketOutlook
                 case IDType.PoomID:
                     return poomId;
                 case IDType.MapiID:
-                    return mapiId.GetHashCode();
+                    // Taken from the bytes, so equal ids in separate arrays hash alike.
+                    int hash = 0;
+                    foreach (byte b in mapiId)
+                        hash = hash * 31 + b;
+                    return hash;
 #endif
                 default:
                     return 0;
@@ -441,6 +446,8 @@ namespace InTheHand.WindowsMobile.PocketOutlook
             {
                 return 1;
             }
+            if (type == IDType.MapiID)
+                return string.CompareOrdinal(ToString(), obj.ToString());
             return poomId.CompareTo(((ItemId)obj).poomId);
         }
         public object Value
@@ -480,6 +487,7 @@ namespace InTheHand.WindowsMobile.PocketOutlook
         static internal InTheHand.WindowsCE.Volume m_volume;
 		
         private PimDatabase  mPimDatabase;
+        private bool disposed;
  
         public OutlookSession()
         {
@@ -711,7 +719,18 @@ namespace InTheHand.WindowsMobile.PocketOutlook
         
         protected void Dispose(bool disposing)
         {
+            // A session counts down the shared count once, however often it is disposed.
+            if (disposed)
+                return;
+            disposed = true;
             refcount--;
+
+            // The message window and its database handles are this session's own.
+            if (mPimDatabase != null)
+            {
+                mPimDatabase.Dispose();
+                mPimDatabase = null;
+            }
 
             if ((refcount < 1))
             {
@@ -739,12 +758,6 @@ namespace InTheHand.WindowsMobile.PocketOutlook
                 {
                     m_volume.Dispose();
                     m_volume = null;
-                }
-
-                if (mPimDatabase != null)
-                {
-                    mPimDatabase.Dispose();
-                    mPimDatabase = null;
                 }
             }
         }

@@ -67,7 +67,8 @@ namespace InTheHand.WindowsMobile.PocketOutlook
 
 			public bool MoveNext()
 			{
-				Row row = folder.folder.Current;
+				// Each call reads the contents table's next row, as the other table loops do.
+				Row row = folder.contents.GetCurrentRow();
 				// Enumeration ends when there is no current row.
 				if (row == null)
 				{

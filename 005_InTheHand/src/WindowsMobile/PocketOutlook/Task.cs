@@ -537,8 +537,10 @@ namespace InTheHand.WindowsMobile.PocketOutlook
                 // An 8-byte native block is passed in for the call to fill with blob data, and it
                 // is freed once that data has been copied into a CeBlob.
                 IntPtr phBytes = ComMarshal.AllocHGlobal(8);
-                // The HRESULT from this call is not checked, unlike the setter.
-                Invoke((int)TaskMethod.GetBodyInk, (IntPtr)phBytes);
+                // A failing HRESULT frees the block and throws before it is read.
+                int hr = Invoke((int)TaskMethod.GetBodyInk, (IntPtr)phBytes);
+                if (hr < 0) ComMarshal.FreeHGlobal(phBytes);
+                ComMarshal.ThrowExceptionForHR(hr);
                 CeBlob blob = CeBlob.FromHLocal(phBytes);
                 ComMarshal.FreeHGlobal(phBytes);
                 
@@ -551,11 +553,12 @@ namespace InTheHand.WindowsMobile.PocketOutlook
                 // convert the byte[] to a CeBlob
                 CeBlob blob = new CeBlob(value);
                 // The native copy must stay allocated until the Invoke call completes, so it is
-                // freed only afterwards.
+                // freed only afterwards, before a failing HRESULT throws.
                 IntPtr phLocal = blob.ToHLocal();
-                ComMarshal.ThrowExceptionForHR(Invoke((int)TaskMethod.SetBodyInk, new object[] { phLocal }));
+                int hr = Invoke((int)TaskMethod.SetBodyInk, new object[] { phLocal });
                 blob.Dispose();
                 ComMarshal.FreeHGlobal(phLocal);
+                ComMarshal.ThrowExceptionForHR(hr);
             }
         }
         #endregion

@@ -26,9 +26,9 @@ namespace InTheHand.WindowsMobile.PocketOutlook
             set
             {
                 Invoke((int)TaskCollectionMethod.SetIncludeRecurrences, new object[] { value });
-                // Only turning recurrences off raises a Reset notification, carrying the count at
-                // that moment. Turning them on raises nothing.
-                if (!value) OnListChanged(new ListChangedEventArgs(ListChangedType.Reset, Count));
+                // Turning recurrences on or off raises a Reset notification, carrying the count at
+                // that moment.
+                OnListChanged(new ListChangedEventArgs(ListChangedType.Reset, Count));
             }
         }
 
