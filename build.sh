@@ -5,6 +5,6 @@ cd "$(dirname "$0")"
 mkdir -p bin tests/bin
 gcc -shared -fPIC -O2 -o bin/libdevice.so stubs/device.c
 cp bin/libdevice.so tests/bin/
-for project in 001_vga/src/vga.vbproj 003_Project1/src/Project1.vbproj 002_WeekPlanner/src/WeekPlanner.vbproj 004_Jahrx/src/Jahrx.vbproj tests/Tests.vbproj; do
+for project in vga/src/vga.vbproj Project1/src/Project1.vbproj WeekPlanner/src/WeekPlanner.vbproj Jahrx/src/Jahrx.vbproj tests/Tests.vbproj; do
   dotnet build "$project" -nologo -v quiet
 done

@@ -1,4 +1,4 @@
-''' <summary>The year view jahrx.exe (004_Jahrx), through the form Jahrx as its start builds it.</summary>
+''' <summary>The year view jahrx.exe, through the form Jahrx as its start builds it.</summary>
 <Collection("WeekPlanner")>
 Public Class JahrxTests
     Implements IDisposable

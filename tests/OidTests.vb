@@ -1,4 +1,4 @@
-''' <summary>oid.exe (003_Project1): the routines of oid.ini, through its own Main.</summary>
+''' <summary>oid.exe (Project1): the routines of oid.ini, through its own Main.</summary>
 Public Class OidTests
     Private Shared Sub WriteIni(ParamArray lines() As String)
         Dim folder = Path.GetDirectoryName(GetType(Project1.Module1).Assembly.Location)
