@@ -14,7 +14,7 @@ Public Class Jahrx
 
 #Region " allgemeine Einstellungen "
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Jahrx_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         display()
         initsprache()
     End Sub
@@ -122,7 +122,7 @@ Public Class Jahrx
 
         Dim a As Object = Me.Width
 
-        Dim newDays As New Size
+        Dim newDimensions As New Size
 
         Dim newFont = New Font("Tahoma", 4, FontStyle.Regular)
 
@@ -130,13 +130,13 @@ Public Class Jahrx
         ' six months and 3 by 4 shows twelve.
         If myRatio < 1 Then
 
-            newDays.Height = 3
-            newDays.Width = 2
+            newDimensions.Height = 3
+            newDimensions.Width = 2
 
             ' Wider than 400 pixels shows more months, and the font drops to 4 points so they fit.
             If a > 400 Then
-                newDays.Height = 4
-                newDays.Width = 3
+                newDimensions.Height = 4
+                newDimensions.Width = 3
                 Me.OutlookMonthCalendar1.Font = newFont
 
                 ' Starting at 1 January puts the first month of the grid at January. This runs on
@@ -147,15 +147,15 @@ Public Class Jahrx
                 Me.OutlookMonthCalendar1.Value = DateSerial(Year(Now()), 1, 1)
             End If
 
-            Me.OutlookMonthCalendar1.CalendarDimensions = newDays
+            Me.OutlookMonthCalendar1.CalendarDimensions = newDimensions
 
         ElseIf myRatio > 1 Then
-            newDays.Height = 2
-            newDays.Width = 2
+            newDimensions.Height = 2
+            newDimensions.Width = 2
 
             If a > 400 Then
-                newDays.Height = 3
-                newDays.Width = 4
+                newDimensions.Height = 3
+                newDimensions.Width = 4
                 Me.OutlookMonthCalendar1.Font = newFont
                 Me.OutlookMonthCalendar1.Value = DateSerial(Year(Now()), 1, 1)
 
@@ -163,17 +163,17 @@ Public Class Jahrx
                 Me.OutlookMonthCalendar1.Value = DateSerial(Year(Now()), 1, 1)
             End If
 
-            Me.OutlookMonthCalendar1.CalendarDimensions = newDays
+            Me.OutlookMonthCalendar1.CalendarDimensions = newDimensions
 
 
         ElseIf myRatio = 1 Then
 
-            newDays.Height = 1
-            newDays.Width = 2
+            newDimensions.Height = 1
+            newDimensions.Width = 2
 
             If a > 400 Then
-                newDays.Height = 3
-                newDays.Width = 3
+                newDimensions.Height = 3
+                newDimensions.Width = 3
 
                 Me.OutlookMonthCalendar1.Font = newFont
                 Me.OutlookMonthCalendar1.Value = DateSerial(Year(Now()), 1, 1)
@@ -182,7 +182,7 @@ Public Class Jahrx
                 Me.OutlookMonthCalendar1.Value = DateSerial(Year(Now()), 1, 1)
             End If
 
-            Me.OutlookMonthCalendar1.CalendarDimensions = newDays
+            Me.OutlookMonthCalendar1.CalendarDimensions = newDimensions
 
         End If
         ' The small font is kept only where the calendar took it.
@@ -190,7 +190,7 @@ Public Class Jahrx
 
     End Sub
 
-    Private Sub Form1_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub Jahrx_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         display()
     End Sub
 

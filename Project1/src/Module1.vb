@@ -11,7 +11,7 @@ Module Module1
         On Error Resume Next
         Dim x$
         Dim m As Appointment
-        Dim ProgItem As Folder
+        Dim infraredFolder As Folder
         Dim oid%
         Dim croutine As String, cstart As Date, cende As Date
         Dim sr As StreamReader
@@ -46,10 +46,10 @@ Module Module1
                 m.Display()
             Case "ir"
                 m = o.GetItemFromOid(oid, ItemType.Appointment)
-                ProgItem = o.GetDefaultFolder(Folders.Infrared)
-                ProgItem.AddItemToInfraredFolder(ItemType.Appointment, m)
-                ProgItem.SendToInfrared()
-                ProgItem.Dispose()
+                infraredFolder = o.GetDefaultFolder(Folders.Infrared)
+                infraredFolder.AddItemToInfraredFolder(ItemType.Appointment, m)
+                infraredFolder.SendToInfrared()
+                infraredFolder.Dispose()
         End Select
         m.Dispose()
         o.Dispose()

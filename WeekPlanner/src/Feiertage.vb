@@ -1131,7 +1131,7 @@ Module Feiertage
         Dim osterdatexxx = osterMond(Jahr)
 
         ' A quarter of the 29.53-day lunar cycle is 7.3825 days.
-        Dim Gassi As Double = 29.53 / 4    ' ein Viertel des Mondzyklus
+        Dim mondViertel As Double = 29.53 / 4    ' ein Viertel des Mondzyklus
         Dim newmoon As Object = 0
 
         maxy = 50
@@ -1150,9 +1150,9 @@ Module Feiertage
             ' one cycle is 708.72 hours.
             newmoonX = DateAdd("h", (mondStr) * 24, osterdatexxx)
 
-            Dim mondspalte_2 As Date = DateAdd("h", ((Gassi) + mondStr) * 24, osterdatexxx)
-            Dim mondspalte_3 As Date = DateAdd("h", ((Gassi * 2) + mondStr) * 24, osterdatexxx)
-            Dim mondspalte_4 As Date = DateAdd("h", ((Gassi * 3) + mondStr) * 24, osterdatexxx)
+            Dim mondspalte_2 As Date = DateAdd("h", ((mondViertel) + mondStr) * 24, osterdatexxx)
+            Dim mondspalte_3 As Date = DateAdd("h", ((mondViertel * 2) + mondStr) * 24, osterdatexxx)
+            Dim mondspalte_4 As Date = DateAdd("h", ((mondViertel * 3) + mondStr) * 24, osterdatexxx)
 
             Dim datum1, datum2, datum3, datum4 As String
 

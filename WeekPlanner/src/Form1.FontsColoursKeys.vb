@@ -18,7 +18,7 @@ Partial Public Class Form1
     ''' set gives no abbreviations.
     ''' </summary>
     Function WeekDays3(ByVal value As Object)
-        Dim i, wde, wdx As Object
+        Dim i, wde As Object
         ' wdy is rebuilt on every call with indices 0 to 7, and index 0 is never set here.
         ReDim wdy(7)
         Dim te(7)
@@ -55,7 +55,6 @@ Partial Public Class Form1
             ' Counting i down from 7 to 1 appends Monday first and Sunday last. te(i) for the
             ' current day is already filled above because wdy(i) was just assigned.
             wde = wde & te(i)
-            wdx = wdx & wdy(i)
         Next
         WeekDays3 = wde
 

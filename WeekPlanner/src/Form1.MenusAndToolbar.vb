@@ -58,7 +58,7 @@ Partial Public Class Form1
     End If
     nappointment.Dispose() : nappointment = Nothing
     ap.Dispose() : oa.Dispose()
-    ap = Nothing : Dim tx As ItemType = Nothing : oa = Nothing
+    ap = Nothing : oa = Nothing
     ' Hides the input panel and rebuilds the week so the new item shows.
     InputPanel1.Enabled = False : cacheinit() : dayX() : readAll()
   End Sub
@@ -119,7 +119,7 @@ Partial Public Class Form1
   ''' </summary>
   Public Sub lesen()
     On Error Resume Next
-    Pfad = apath() : Pfad = apath()
+    Pfad = apath()
     Dim sr As IO.StreamReader
     sr = IO.File.OpenText(Pfad & "color.ini")
     Dim ffrh, ffgh, ffbh, ffrv, ffgv, ffbv

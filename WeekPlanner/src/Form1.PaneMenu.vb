@@ -119,10 +119,9 @@ Partial Public Class Form1
             ' antwort stays empty if Sprache is neither 0 nor 1, so the data is reloaded without
             ' asking.
             Dim antwort As Object
-            If Sprache = 0 Then antwort = MsgBox("Möchten Sie jetzt die Daten neu einlesen?", 36, "Outlookdaten...") ' Ja/Nein
-            If Sprache = 1 Then antwort = MsgBox("Would you like read new the data?", 36, "Outlookdata...") ' Ja/Nein ' Ja=6 / Nein=7
-            ' Style 36 is Yes/No with a question icon. MsgBox returns 6 for Yes and 7 for No.
-            If antwort = 7 Then Exit Sub
+            If Sprache = 0 Then antwort = MsgBox("Möchten Sie jetzt die Daten neu einlesen?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Outlookdaten...")
+            If Sprache = 1 Then antwort = MsgBox("Would you like read new the data?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Outlookdata...")
+            If antwort = MsgBoxResult.No Then Exit Sub
             Refresh()
             cacheinit() : dayX() : readAll()
         End If
@@ -152,9 +151,9 @@ Partial Public Class Form1
 
         If oid = "" Then Exit Sub
 
-        If Sprache = 0 Then p = MsgBox("Wollen Sie diesen Eintrag löschen? " & myserie, 36, "Löschen...") ' Ja/Nein
-        If Sprache = 1 Then p = MsgBox("Would you like delete this entry? " & myserie, 36, "Delete...")
-        If p = 7 Then Exit Sub ' Nein
+        If Sprache = 0 Then p = MsgBox("Wollen Sie diesen Eintrag löschen? " & myserie, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Löschen...")
+        If Sprache = 1 Then p = MsgBox("Would you like delete this entry? " & myserie, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Delete...")
+        If p = MsgBoxResult.No Then Exit Sub
 
         Dim myOutlookApp As New OutlookApplication
         Dim appt As Appointment
@@ -167,10 +166,10 @@ Partial Public Class Form1
         ' RecurrenceType -1 counts as a single appointment. Any other value asks first, because
         ' the whole series is deleted.
         If serialdel <> -1 Then
-            If Sprache = 0 Then p = MsgBox("Dies ist ein Serientermin. Alle Termine dieser Serie werden gelöscht. Wollen Sie diese Serie löschen?", 36, "Serie löschen...") ' Ja/Nein
-            If Sprache = 1 Then p = MsgBox("That is a serial appointment. All appointment of this serial would be delete. Would you like delete this serial?", 36, "Serial delete...")
+            If Sprache = 0 Then p = MsgBox("Dies ist ein Serientermin. Alle Termine dieser Serie werden gelöscht. Wollen Sie diese Serie löschen?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Serie löschen...")
+            If Sprache = 1 Then p = MsgBox("That is a serial appointment. All appointment of this serial would be delete. Would you like delete this serial?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Serial delete...")
             ' No skips the delete and the list update but still releases the objects.
-            If p = 7 Then GoTo jump ' Nein
+            If p = MsgBoxResult.No Then GoTo jump
         End If
         appt.Delete()
         ' An entry that could not be fetched or deleted keeps its row.

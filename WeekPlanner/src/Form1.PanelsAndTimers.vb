@@ -54,10 +54,10 @@ Partial Public Class Form1
         If Sprache = 0 Then
             ' Days counted from 31 December of the previous year give the day of the year: 1
             ' February is day 32.
-            Label16.Text = Mid(WeekdayNameB(Weekday(xxx, FirstDayOfWeek.Sunday)), 1, 2) & ", " & FormatDateTime(xxx, 2) & ", Tag: " & DateDiff(DateInterval.Day, DateSerial(xxx.Year - 1, 12, 31), Now, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+            Label16.Text = Mid(WeekdayNameB(Weekday(xxx, FirstDayOfWeek.Sunday)), 1, 2) & ", " & FormatDateTime(xxx, DateFormat.ShortDate) & ", Tag: " & DateDiff(DateInterval.Day, DateSerial(xxx.Year - 1, 12, 31), Now, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
             Label17.Text = ("Schaltjahr: " & IstSchaltjahr(xxx.Year))
         Else
-            Label16.Text = Mid(WeekdayNameB(Weekday(xxx, FirstDayOfWeek.Sunday)), 1, 2) & ", " & FormatDateTime(xxx, 2) & ", Day: " & DateDiff(DateInterval.Day, DateSerial(xxx.Year - 1, 12, 31), Now, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+            Label16.Text = Mid(WeekdayNameB(Weekday(xxx, FirstDayOfWeek.Sunday)), 1, 2) & ", " & FormatDateTime(xxx, DateFormat.ShortDate) & ", Day: " & DateDiff(DateInterval.Day, DateSerial(xxx.Year - 1, 12, 31), Now, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
             Label17.Text = ("Leap Year: " & IstSchaltjahr(xxx.Year))
         End If
     End Sub
@@ -185,12 +185,12 @@ Partial Public Class Form1
             Label19.Visible = False
         End If
 
-        Dim users As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Telvotra\WeekPlanner", True)
-        Dim username = users.GetValue("Refresh")
+        Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Telvotra\WeekPlanner", True)
+        Dim refreshRequest = key.GetValue("Refresh")
         ' A Refresh value of 1 asks for a reload. It is set back to 0 first, so each request is
         ' handled once.
-        If username = 1 Then
-            users.SetValue("Refresh", 0, RegistryValueKind.DWord)
+        If refreshRequest = 1 Then
+            key.SetValue("Refresh", 0, RegistryValueKind.DWord)
             InputPanel1.Enabled = False
             Me.Refresh()
             cacheinit()
@@ -199,14 +199,14 @@ Partial Public Class Form1
         End If
 
         ' Jahrx asks for a jump to the date stored in Datum. Share mode ignores it.
-        If users.GetValue("Jahrx") = 1 And Share = False Then
-            users.SetValue("Jahrx", 0)
-            datex = users.GetValue("Datum")
+        If key.GetValue("Jahrx") = 1 And Share = False Then
+            key.SetValue("Jahrx", 0)
+            datex = key.GetValue("Datum")
             cacheinit()
             dayX()
             readAll()
         End If
-        users.Close()
+        key.Close()
 
         bxx = bxx + 1
         ' The battery display is updated on every tenth tick only.
@@ -351,19 +351,19 @@ Partial Public Class Form1
         ListBox10.Items.Clear()
         Dim zeit As DateTime = "00:00:00"
         Dim i
-        Dim users As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Microsoft\Clock\", True)
-        Dim y = users.SubKeyCount - 1
+        Dim key As RegistryKey = Registry.LocalMachine.OpenSubKey("Software\Microsoft\Clock\", True)
+        Dim y = key.SubKeyCount - 1
         ' Clock subkeys are named 0 to SubKeyCount - 1 and opened by that number. The list numbers
         ' them from 1. Each key is closed before the next one is opened.
         For i = 0 To y
-            users.Close()
-            users = Registry.LocalMachine.OpenSubKey("Software\Microsoft\Clock\" & i, True)
-            Dim username As Byte() = CType(users.GetValue("AlarmTime"), Byte())
-            Dim status As Byte() = CType(users.GetValue("AlarmFlags"), Byte())
-            Dim tag As Byte() = CType(users.GetValue("AlarmDays"), Byte())
+            key.Close()
+            key = Registry.LocalMachine.OpenSubKey("Software\Microsoft\Clock\" & i, True)
+            Dim alarmTime As Byte() = CType(key.GetValue("AlarmTime"), Byte())
+            Dim status As Byte() = CType(key.GetValue("AlarmFlags"), Byte())
+            Dim tag As Byte() = CType(key.GetValue("AlarmDays"), Byte())
             ' AlarmTime holds minutes past midnight, high byte second. The bytes &H1E, &H02 give
             ' &H21E = 542, shown as 09:02.
-            Dim x = Int("&H" & Hex(username(1).ToString) & Strings.Right("0" & Hex(username(0).ToString), 2))
+            Dim x = Int("&H" & Hex(alarmTime(1).ToString) & Strings.Right("0" & Hex(alarmTime(0).ToString), 2))
             Dim y2 = Int("&H" & Hex(status(0).ToString))
             ' A first AlarmFlags byte of 1 puts the bell symbol before the entry; any other value
             ' gets three spaces.
@@ -387,7 +387,7 @@ Partial Public Class Form1
             Dim t = y2 & "#" & (i + 1) & " " & x & xxx2
             ListBox10.Items.Add(t)
         Next
-        users.Close()
+        key.Close()
     End Sub
 
 End Class

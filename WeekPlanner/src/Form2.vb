@@ -77,21 +77,21 @@ Public Class Form2
         mouse(11)
         Dim n As Object = 0
         Dim MyApplication As New OutlookApplication()
-        Dim current, returnvalue As Object
+        Dim current, betreff As Object
         Dim myitem As Appointment
         Dim Appointments As OutlookItemCollection
-        Dim item, datei As Object
+        Dim item, zeitraum As Object
         Dim Monatsende As Object
         Dim von As Object
         Dim datumbis As Object
-        Dim cur, datumzeit, beispielbild, dark, darkd, darkb As Object
+        Dim cur, datumzeit, bildindex, dark, darkd, darkb As Object
         ' The last day of the month is the day before the first of the next month. Monat 12 gives
         ' DateSerial(Jahr, 13, 1), which rolls into January, so Monatsende is 31.
         Monatsende = VB.Day(DateAdd("d", -1, DateSerial(Jahr, Monat + 1, 1)))
         Select Case was
             Case 1
-                von = FormatDateTime(datex, 2)
-                datumbis = FormatDateTime(datex, 2)
+                von = FormatDateTime(datex, DateFormat.ShortDate)
+                datumbis = FormatDateTime(datex, DateFormat.ShortDate)
             Case 2
                 ' Case 2 widens to the Monday-to-Sunday week of datex. Case 3 covers the month
                 ' Jahr/Monat.
@@ -100,8 +100,8 @@ Public Class Form2
                 If wochentag = 1 Then
                     z = 0
                 End If
-                datumbis = FormatDateTime(DateAdd("d", z, datex), 2)
-                von = FormatDateTime(DateAdd("d", -6, datumbis), 2)
+                datumbis = FormatDateTime(DateAdd("d", z, datex), DateFormat.ShortDate)
+                von = FormatDateTime(DateAdd("d", -6, datumbis), DateFormat.ShortDate)
             Case 3
                 von = DateSerial(Jahr, Monat, 1)
                 datumbis = DateSerial(Jahr, Monat, Monatsende)
@@ -131,19 +131,19 @@ Public Class Form2
         current = datex
         For Each myitem In Appointments
             current = ""
-            current = FormatDateTime(myitem.Start, 2)
-            cur = FormatDateTime(myitem.End, 2)
+            current = FormatDateTime(myitem.Start, DateFormat.ShortDate)
+            cur = FormatDateTime(myitem.End, DateFormat.ShortDate)
             Dim days As Object = DateDiff("d", current, cur)
-            returnvalue = myitem.Subject
+            betreff = myitem.Subject
             ' Entries with an empty subject, or spanning more than one calendar day, get no row
             ' here, nor timed entries that end on the next day. Multi-day entries of the week come
             ' from readTodayAll instead.
-            If returnvalue = "" Or days > 1 Or (days = 1 And myitem.AllDayEvent = False) Then
+            If betreff = "" Or days > 1 Or (days = 1 And myitem.AllDayEvent = False) Then
             Else
                 If current <> cur Then
-                    datei = VB.Day(current) & "-" & VB.Day(cur)
+                    zeitraum = VB.Day(current) & "-" & VB.Day(cur)
                 Else
-                    datei = VB.Day(current)
+                    zeitraum = VB.Day(current)
                 End If
                 Dim Anfangszeit As Object = FormatDateTime(myitem.Start, DateFormat.ShortTime)
                 Dim Endezeit As Object = FormatDateTime(myitem.End, DateFormat.ShortTime)
@@ -169,7 +169,7 @@ Public Class Form2
                 Dim lvi As New ListViewItem()
                 liste.Items.Add(lvi)
                 lvi.Text = datumzeit
-                lvi.SubItems.Add(returnvalue & Location)
+                lvi.SubItems.Add(betreff & Location)
                 lvi.SubItems.Add(CStr(myitem.Oid))
                 ' Icon index by RecurrenceType: 0 gives 0, 1 gives 1, 2 and 3 give 2, 5 and 6 give
                 ' 3. Everything else, including -1 (not recurring, as the delete handler treats
@@ -177,23 +177,23 @@ Public Class Form2
                 ' rows.
                 Select Case myitem.RecurrencePattern.RecurrenceType
                     Case 0
-                        beispielbild = 0
+                        bildindex = 0
                     Case 1
-                        beispielbild = 1
+                        bildindex = 1
                     Case 2, 3
-                        beispielbild = 2
+                        bildindex = 2
                     Case 5, 6
-                        beispielbild = 3
+                        bildindex = 3
                     Case Else
-                        beispielbild = 5
+                        bildindex = 5
                 End Select
                 If myitem.AllDayEvent = True Then
-                    beispielbild = 4
+                    bildindex = 4
                 End If
-                lvi.ImageIndex = beispielbild
+                lvi.ImageIndex = bildindex
             End If
-20:         darkd = datei
-            darkb = returnvalue
+20:         darkd = zeitraum
+            darkb = betreff
             dark = datumzeit
         Next
         liste.Visible = True
@@ -209,13 +209,13 @@ Public Class Form2
     Sub readTodayAll(ByVal liste As ListView)
         On Error Resume Next
         mouse(11)
-        Dim returnvalue, betreff As Object
+        Dim osVersion, betreff As Object
         Dim myitem As Appointment
         Dim Appointments As OutlookItemCollection
-        Dim item, datei As Object
+        Dim item, zeitraum As Object
         Dim zeile As Object = vbCrLf
         Dim current, za As Date
-        Dim summer As Object
+        Dim laenge As Object
         Dim dateiv, darkd, darkb, dark As Object
         wochenGrenzen()
         Dim MyApplication As New OutlookApplication()
@@ -236,16 +236,14 @@ Public Class Form2
             .Sort("[Start]", False)
             Appointments = .Restrict("[Start] >= " & Chr(34) & anfang & Chr(34) & " AND [Start] <= " & Chr(34) & enddatum & Chr(34))
         End With
-        Dim OldTimerValue As Object
-        OldTimerValue = Appointments.Count
         darkd = "-1"
         darkb = "-1"
         dark = "-1"
         dateiv = sonntag
-        datei = sonntag
+        zeitraum = sonntag
         current = sonntag
         item = 0
-        returnvalue = VersionOS()
+        osVersion = VersionOS()
         For Each myitem In Appointments
             current = ""
             za = ""
@@ -254,23 +252,23 @@ Public Class Form2
             ' When VersionOS() returns 2005 or later, the end date of an all-day entry is moved back
             ' one day. A one-day all-day entry then gives za = current and tage 0, so it is not
             ' listed as multi-day.
-            If (returnvalue >= 2005) And (myitem.AllDayEvent = True) Then
+            If (osVersion >= 2005) And (myitem.AllDayEvent = True) Then
                 za = DateAdd(DateInterval.Day, -1, za)
             End If
             If Sprache = 0 Then
-                summer = 6
+                laenge = 6
             Else
-                summer = 5
+                laenge = 5
             End If
             ' Keep only the day and month of the short date text. "dd.mm.yyyy" gives "dd.mm." (6
             ' characters) and "mm/dd/yyyy" gives "mm/dd" (5). This relies on the device short date
             ' format matching the language.
-            Dim days1 As Object = Mid(current, 1, summer)
-            Dim days2 As Object = Mid(za, 1, summer)
+            Dim days1 As Object = Mid(current, 1, laenge)
+            Dim days2 As Object = Mid(za, 1, laenge)
             If current <> za Then
-                datei = days1 & "-" & days2
+                zeitraum = days1 & "-" & days2
             Else
-                datei = ""
+                zeitraum = ""
             End If
             Dim tage As Object = DateDiff("d", current, za)
             Dim wocheaktuell As Object = WocheX(sonntag)
@@ -302,7 +300,7 @@ Public Class Form2
                             End If
                             Dim lvi As New ListViewItem()
                             liste.Items.Add(lvi)
-                            lvi.Text = datei
+                            lvi.Text = zeitraum
                             lvi.SubItems.Add(betreff & Location)
                             lvi.SubItems.Add(CStr(myitem.Oid))
                             lvi.ImageIndex = 6

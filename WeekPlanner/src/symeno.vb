@@ -74,15 +74,15 @@ Module symeno
         Dim rgkey As InTheHand.Win32.RegistryKey
         rgkey = _
         InTheHand.Win32.Registry.CurrentUser.OpenSubKey("ControlPanel\Sip", False)
-        Dim LeftMargin As Object
-        LeftMargin = rgkey.GetValue("MenuBarHeight")
+        Dim menuBarHeight As Object
+        menuBarHeight = rgkey.GetValue("MenuBarHeight")
         rgkey.Close()
 
         ' A MenuBarHeight above 26 is taken as a high-resolution screen. If the key or value is
-        ' missing, LeftMargin stays unset, compares as zero and gives False.
-        If LeftMargin > 26 Then
+        ' missing, menuBarHeight stays unset, compares as zero and gives False.
+        If menuBarHeight > 26 Then
             vga = True
-        ElseIf LeftMargin <= 26 Then
+        ElseIf menuBarHeight <= 26 Then
             vga = False
         End If
 
@@ -109,7 +109,7 @@ Module symeno
         Dim msg1
         If Sprache = 0 Then msg1 = "Dies ist eine Demoversion, es sind nicht alle Funktionen verfügbar."
         If Sprache = 1 Then msg1 = "This is a Demo version. Not all functions are available."
-        MsgBox(msg1, 64, "Demo...")
+        MsgBox(msg1, MsgBoxStyle.Information, "Demo...")
 
     End Sub
 
@@ -125,10 +125,10 @@ Module symeno
 
     Public Sub msgBeep(ByVal MB As Integer)
         Dim MB2
-        If MB = 16 Then MB2 = MB_ICONHAND
-        If MB = 32 Then MB2 = MB_ICONQUESTION
-        If MB = 48 Then MB2 = MB_ICONEXCLAMATION
-        If MB = 64 Then MB2 = MB_ICONASTERISK
+        If MB = MB_ICONHAND Then MB2 = MB_ICONHAND
+        If MB = MB_ICONQUESTION Then MB2 = MB_ICONQUESTION
+        If MB = MB_ICONEXCLAMATION Then MB2 = MB_ICONEXCLAMATION
+        If MB = MB_ICONASTERISK Then MB2 = MB_ICONASTERISK
         MessageBeep(MB2)
     End Sub
 
@@ -261,11 +261,7 @@ Module symeno
             MYBOX_W2 = "Web: www.planner.example/en"
             MYBOX = "© 2004 Planner.example" & MYBOX_W0 & "Author: Max Muster" & MYBOX_W0 & "Berlin (Germany)" & MYBOX_W0 & "Version: " & ver & MYBOX_W0 & MYBOX_W1 & MYBOX_W0 & MYBOX_W2
         End If
-        Dim obj As New AssemblyName
-
-        Dim name_version = obj.Name
-
-        MsgBox(MYBOX, 48)
+        MsgBox(MYBOX, MsgBoxStyle.Exclamation)
     End Sub 'info
     Public Sub Programminfo2()
         On Error Resume Next
@@ -274,8 +270,8 @@ Module symeno
         Dim Datei As Object
         Dim ver2 As Object
         Dim buy As Object
-        ' Format 2 is the short date of the executable's creation time.
-        ver2 = ver & " Time: " & FormatDateTime(File.GetCreationTime(Pfad & exe), 2)
+        ' The short date of the executable's creation time.
+        ver2 = ver & " Time: " & FormatDateTime(File.GetCreationTime(Pfad & exe), DateFormat.ShortDate)
         Dim app2 = app
         If Sprache = 0 Then buy = buy0
         If Sprache = 1 Then buy = buy1
@@ -371,9 +367,7 @@ Module symeno
     Public Sub openMail(ByVal URL)
         ' The mailto: address is handed to the browser, which passes it on to the mail client.
         URL = "mailto:" & URL
-        Dim x As Object
-
-        x = CreateProcess("iexplore", URL, 0, 0, 0, 0, 0, 0, 0, 0)
+        CreateProcess("iexplore", URL, 0, 0, 0, 0, 0, 0, 0, 0)
     End Sub
 
     Public Function VersionOS() As Integer
@@ -395,7 +389,7 @@ Module symeno
     Public Function convertzeit(ByVal zeit)
         ' Today's short date is prepended so Hour can parse a bare time text. For example "14:30"
         ' gives hour 14 and "02:30 PM", while "09:15" keeps its own text and becomes "09:15 AM".
-        Dim xxx = Hour(FormatDateTime(Now, 2) & " " & zeit)
+        Dim xxx = Hour(FormatDateTime(Now, DateFormat.ShortDate) & " " & zeit)
         If xxx = 0 And zeit <> "" Then convertzeit = "12:" & Format(Minute(zeit), "00") & " AM"
         If xxx > 0 And xxx < 12 Then convertzeit = zeit & " AM"
         If xxx = 12 Then convertzeit = "12:" & Format(Minute(zeit), "00") & " PM"
@@ -417,11 +411,9 @@ Module symeno
         Dim cs As String
         cs = "#NETCF_AGL_BASE_"
         With Form
-            Dim test As Integer
             ' The form's window is found by the .NET CF window class and its caption. Form.Text
             ' must be set and unique, or another window may be hit.
-            test = FindWindow(cs, .Text)
-            hndL = test
+            hndL = FindWindow(cs, .Text)
         End With
         ' False hides the Start icon and True shows it again.
         If Wert = False Then erg = SHFullScreen(hndL, SHFS_HIDESTARTICON) Else erg = SHFullScreen(hndL, SHFS_SHOWSTARTICON)
@@ -433,9 +425,7 @@ Module symeno
         Dim cs As String
         cs = "#NETCF_AGL_BASE_"
         With form
-            Dim test As Integer
-            test = FindWindow(cs, .Text)
-            HWND = test
+            HWND = FindWindow(cs, .Text)
         End With
 
         pos = &H3 ' SWP_NOSIZE Or SWP_NOMOVE: only the windows' order changes.
