@@ -312,8 +312,8 @@ Module symeno
         End If
     End Sub
     Public Function apath()
-        ' The result always ends in a directory separator, so callers can append file names directly, as
-        ' with Pfad & exe.
+        ' The result always ends in a directory separator, so callers can append file names
+        ' directly, as with Pfad & exe.
         Dim Pfad = Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
         If Mid(Pfad, Len(Pfad)) <> Path.DirectorySeparatorChar Then
             apath = Pfad & Path.DirectorySeparatorChar
